@@ -36,7 +36,16 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        pbox.BackgroundImage = Image.FromFile(appPats & "\map\map.jpg")
+        pbox.BackgroundImage = Image.FromFile(Path.Combine(appPats, "map", "map.jpg"))
+    End Sub
+
+    Private Sub pbox_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' Starts dragging the borderless window by the map; pbox_MouseMove moves it, pbox_MouseUp ends it.
+        If e.Button = Windows.Forms.MouseButtons.Left Then
+            mouseOffset = New Point(-e.X - pbox.Left, -e.Y - pbox.Top)
+            isMouseDown = True
+            Cursor = Cursors.SizeAll
+        End If
     End Sub
 
     Private Sub pbox_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbox.MouseMove
@@ -229,7 +238,7 @@ Public Class Form1
             pbox.BackgroundImage = Nothing
             Button2.Text = "Load Map"
         ElseIf Button2.Text = "Load Map" Then
-            pbox.BackgroundImage = Image.FromFile(appPats & "\map\map.jpg")
+            pbox.BackgroundImage = Image.FromFile(Path.Combine(appPats, "map", "map.jpg"))
             Button2.Text = "Unload Map"
         End If
 
