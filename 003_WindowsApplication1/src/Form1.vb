@@ -128,7 +128,7 @@ Public Class Form1
         Dim TimeOfDay As String() = New String(6) {Now.Year, Now.Month, Now.Day, Now.Hour, Now.Minute, Now.Second, Now.Millisecond}
         Dim FileName As String = String.Concat(TimeOfDay)
         FileName = FileName.Replace("/", "")
-        Dim filenewname As String = appPats & "\" & "Screen" & FileName & ".jpeg"
+        Dim filenewname As String = Path.Combine(appPats, "Screen" & FileName & ".jpeg")
 
         Dim tsrt As Integer
         If wmp.Checked = True Then
