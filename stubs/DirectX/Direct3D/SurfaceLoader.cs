@@ -1,0 +1,22 @@
+// Stand-in for Managed DirectX (not the real library): only what this project calls, written for it.
+namespace Microsoft.DirectX.Direct3D
+{
+	/// <summary>Copies pixels between texture levels.</summary>
+	public static class SurfaceLoader
+	{
+		/// <summary>
+		/// Converts the source level into the destination level's format and size: Filter.None copies
+		/// without scaling (outside the source is transparent black), other filters scale. Source
+		/// pixels equal to a non-zero colorKey (0xAARRGGBB) become transparent black.
+		/// </summary>
+		public static void FromSurface(Surface destSurface, Surface srcSurface, Filter filter, int colorKey)
+		{
+			Texture src = srcSurface.Texture;
+			Texture dest = destSurface.Texture;
+			int[] pixels = src.GetPixels(srcSurface.Level);
+			PixelData.ApplyColorKey(pixels, colorKey);
+			dest.SetPixels(destSurface.Level, PixelData.Scale(pixels, src.LevelWidth(srcSurface.Level), src.LevelHeight(srcSurface.Level),
+				dest.LevelWidth(destSurface.Level), dest.LevelHeight(destSurface.Level), filter));
+		}
+	}
+}
