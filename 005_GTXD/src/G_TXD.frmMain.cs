@@ -4,15 +4,12 @@ using System.Drawing;
 using System.Data;
 using System.Windows.Forms;
 using System.IO;
-using RenderWare;
 using TXD;
 using DFF;
 using CommonTools;
 using G_TXD.Dialogs;
-using G_TXD.FilterSettings;
 using Microsoft.DirectX;
 using Microsoft.DirectX.Direct3D;
-using Microsoft.DirectX.Direct3DX;
 using D3D = Microsoft.DirectX.Direct3D;
 using DXG = Microsoft.DirectX.Direct3D;
 

@@ -5,7 +5,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.Diagnostics;
 
-using Crownwood.Magic.Docking;
 using Microsoft.DirectX;
 using Microsoft.DirectX.Direct3D;
 

@@ -277,8 +277,6 @@ namespace G_TXD {
 				renderer.OnRender += renderCallback;
 				Application.Idle += new EventHandler(this.Application_Idle);
 			}
-			// The settings path uses "G-TXD.gsys", while checkFiles tests for "g-txd.gsys". This
-			// only matches on a case-insensitive file system such as the usual Windows one.
 			settings = new settingsFile(Application.StartupPath + "\\config\\G-TXD.gsys");
 			// Everything that creates sprites, textures or language-driven text needs a live
 			// Direct3D device. When device creation failed, these steps are skipped and
@@ -533,7 +531,7 @@ namespace G_TXD {
 			// On first run, a settings file is written in UTF-16 with a default for every key the
 			// form reads, including ten "none" recent slots and a starting window position and
 			// size.
-			if(!File.Exists(Application.StartupPath + "\\config\\g-txd.gsys")) {
+			if(!File.Exists(Application.StartupPath + "\\config\\G-TXD.gsys")) {
 				StreamWriter sw = new StreamWriter(Application.StartupPath + "\\config\\G-TXD.gsys", false, Encoding.Unicode);
 				sw.Write("//G-TXD Settings file  -- www.toolsite.example -- Author\r\n\r\n");
 				sw.Write("style=3\r\ncontinue=true\r\nlastExtractPath=\r\nlastAddPath=\r\nlastOpenPath=\r\nlastNewPath=\r\nlastDFFAdd=\r\nlastSearch=\r\nconfirmDelete=true\r\ngridLines=false\r\nlanguage=english.lng\r\nfirstRun=true\r\nextraInfo=true\r\nalphaEnds=_a,a,_alpha,alpha,-a,-alpha,_m\r\nlastFormat=0\r\nmipLevels=1\r\nfileType=false\r\nimageEditor=\r\nrecent=0\r\nrecent1=none\r\nrecent2=none\r\nrecent3=none\r\nrecent4=none\r\nrecent5=none\r\nrecent6=none\r\nrecent7=none\r\nrecent8=none\r\nrecent9=none\r\nrecent10=none\r\nleft=40\r\ntop=109\r\nheight=640\r\nwidth=870\r\nsplitterDistance=342\r\ninvertMouse=true\r\n");
