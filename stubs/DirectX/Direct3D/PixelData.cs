@@ -102,6 +102,7 @@ namespace Microsoft.DirectX.Direct3D
 				// Dxt1 keeps 1-bit alpha only when some pixel is more than half transparent.
 				BcEncoder encoder = new BcEncoder(format == Format.Dxt3 ? CompressionFormat.Bc2 : (transparent ? CompressionFormat.Bc1WithAlpha : CompressionFormat.Bc1));
 				encoder.OutputOptions.GenerateMipMaps = false;
+				encoder.OutputOptions.Quality = CompressionQuality.Fast;
 				return encoder.EncodeToRawBytes(bgra, paddedWidth, paddedHeight, PixelFormat.Bgra32)[0];
 			}
 			byte[] data = new byte[LevelSize(format, width, height)];
