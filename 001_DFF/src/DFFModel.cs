@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using Microsoft.DirectX.Direct3D;
 using CommonTools;
+using TXD;
 
 using Microsoft.DirectX;
 
@@ -332,7 +333,7 @@ namespace DFF
                 clump.GeometryList.Geometry[geometryPos].NormalInfo = new RWGeometryNormalInfo[clump.GeometryList.Geometry[geometryPos].VertexCount];
                 for (i = 0; i < clump.GeometryList.Geometry[geometryPos].VertexCount; i += 1)
                 {
-                    clump.GeometryList.Geometry[geometryPos].VertexInfo[i] = new RWGeometryVertexInfo(br.ReadSingle(), br.ReadSingle(), br.ReadSingle());
+                    clump.GeometryList.Geometry[geometryPos].NormalInfo[i] = new RWGeometryNormalInfo(br.ReadSingle(), br.ReadSingle(), br.ReadSingle());
                 }
             }
             // This resync makes parsing tolerant of geometry layouts whose optional blocks differ
@@ -369,8 +370,8 @@ namespace DFF
         }
 
         /// <summary>
-        /// The split header is three Int32 values. Each split then gives a material index and a
-        /// count, followed by that many Int32 vertex indices.
+        /// The split header is three Int32 values. Each split then gives a count and a material
+        /// index, followed by that many Int32 vertex indices.
         /// </summary>
         private void parseMaterialSplit()
         {
