@@ -455,7 +455,7 @@ namespace IMG
             {
                 if(j != 0)
                 {
-                    indexes[j] = indexes[j] - 1;
+                    indexes[j] = indexes[j] - j;
                 }
 
                 startIndexShift = indexes[j];

@@ -218,7 +218,7 @@ namespace IMG
             {
                 if(j!=0)
                 {
-                    indexes[j] = indexes[j] - 1;
+                    indexes[j] = indexes[j] - j;
                 }
 
                 startIndexShift = indexes[j];
@@ -294,7 +294,7 @@ namespace IMG
         /// <returns>The DIR file matching the IMG file or null</returns>
         private string getDIRFromIMG(string IMGFile)
         {
-            IMGFile = IMGFile.ToLower().Trim();
+            IMGFile = IMGFile.Trim();
 
             if(IMGFile.EndsWith(".img"))
             {
