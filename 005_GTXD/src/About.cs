@@ -44,7 +44,7 @@ namespace G_TXD
             this.MinimizeBox = false;
             this.Name = "About";
             this.ShowInTaskbar = false;
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.Text = " G-TXD - About";
             this.ResumeLayout(false);
             this.PerformLayout();

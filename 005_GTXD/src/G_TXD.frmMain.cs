@@ -498,6 +498,7 @@ namespace G_TXD
 
 		private void textureNameTextBox_TextChanged(object sender, System.EventArgs e)
 		{
+			countNameLengths();
 			if(!ArchivesOpen())
 			{
 				return;
@@ -528,6 +529,7 @@ namespace G_TXD
 		}
 		private void alphaNameTextBox_TextChanged(object sender, System.EventArgs e)
 		{
+			countNameLengths();
 			if(!ArchivesOpen())
 			{
 				return;

@@ -841,10 +841,12 @@ namespace G_TXD
 
         private void autoLastOpenedToolStripMenuItem_Click(object sender, EventArgs e)
         {
+            settings.setValue("continue", autoLastOpenedToolStripMenuItem.Checked ? "true" : "false");
         }
 
         private void confirmFileDeleteToolStripMenuItem_Click(object sender, EventArgs e)
         {
+            settings.setValue("confirmDelete", confirmFileDeleteToolStripMenuItem.Checked ? "true" : "false");
         }
 
         private void showExtraInfoToolStripMenuItem_Click(object sender, EventArgs e)
