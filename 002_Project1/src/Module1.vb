@@ -498,7 +498,7 @@ Recompile:
 eh:
         Form1.DefInstance.StatusBarPanel2.Text = ("Error: " & CType(Err.Number, String) & ", " & Err.Description)
         Form1.DefInstance.pbrDecompile.Visible = False
-        GoTo A
+        Resume A
     End Sub
 
     ''' <summary>
@@ -537,7 +537,22 @@ eh:
         Return True
     End Function
 
+    ''' <summary>
+    ''' Draws the loaded section 1a (red) and 1b (blue) nodes on bmpBitmap, one pixel a unit: x from
+    ''' the west edge lngLB_x, y from the south edge lngLB_y, mirrored with ToX so north is up.
+    ''' Nodes outside the area square fall off the bitmap.
+    ''' </summary>
     Public Sub MaakBitmap()
+        Dim i As Integer
+        Dim g As Graphics = Graphics.FromImage(bmpBitmap)
+        g.Clear(Color.White)
+        g.Dispose()
+        For i = 0 To UBound(typarrSect1a)
+            MaakCircel(typarrSect1a(i).dblX / 8 - nsqNode.lngLB_x, ToX(typarrSect1a(i).dblY / 8 - nsqNode.lngLB_y), bmpBitmap, Color.Red)
+        Next
+        For i = 0 To UBound(typarrSect1b)
+            MaakCircel(typarrSect1b(i).dblX / 8 - nsqNode.lngLB_x, ToX(typarrSect1b(i).dblY / 8 - nsqNode.lngLB_y), bmpBitmap, Color.Blue)
+        Next
     End Sub
 
     ''' <summary>
