@@ -87,8 +87,19 @@ namespace Microsoft.DirectX.Direct3D
 			locked = null;
 		}
 
+		public int LevelCount { get { return levels.Length; } }
+
+		public SurfaceDescription GetLevelDescription(int level)
+		{
+			CheckLevel(level);
+			SurfaceDescription description = new SurfaceDescription();
+			description.Format = format;
+			description.Width = LevelWidth(level);
+			description.Height = LevelHeight(level);
+			return description;
+		}
+
 		internal Format Format { get { return format; } }
-		internal int LevelCount { get { return levels.Length; } }
 		internal int LevelWidth(int level) { return Math.Max(1, width >> level); }
 		internal int LevelHeight(int level) { return Math.Max(1, height >> level); }
 		internal byte[] LevelBytes(int level) { return levels[level]; }
