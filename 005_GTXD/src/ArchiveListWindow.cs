@@ -229,8 +229,7 @@ namespace G_TXD
             this.goButton.TextAlign = ContentAlignment.MiddleRight;
             this.goButton.UseVisualStyleBackColor = true;
             this.goButton.Click += new EventHandler(this.goButton_Click);
-            base.AutoScaleDimensions = new SizeF(6f, 13f);
-            base.AutoScaleMode = AutoScaleMode.Font;
+            // The windows built on this one set the scaling once their own controls are in.
             base.ClientSize = new Size(530, 330);
             base.Controls.Add(this.filesLabel);
             base.Controls.Add(this.filesListBox);

@@ -57,7 +57,7 @@ namespace G_TXD
             this.outFolderTextBox = new TextBox();
             this.locateFolder = new Button();
             base.SuspendLayout();
-            this.saveSameCheckBox.AutoSize = true;
+            this.saveSameCheckBox.Size = new Size(400, 20);
             this.saveSameCheckBox.Checked = true;
             this.saveSameCheckBox.Location = new Point(12, 236);
             this.saveSameCheckBox.Name = "saveSameCheckBox";
@@ -79,6 +79,8 @@ namespace G_TXD
             base.Controls.Add(this.saveSameCheckBox);
             base.Controls.Add(this.outFolderTextBox);
             base.Controls.Add(this.locateFolder);
+            base.AutoScaleDimensions = new SizeF(6f, 13f);
+            base.AutoScaleMode = AutoScaleMode.Font;
             base.Name = "ConverterWindow";
             base.ResumeLayout(false);
             base.PerformLayout();

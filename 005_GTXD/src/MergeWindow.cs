@@ -72,6 +72,8 @@ namespace G_TXD
             base.Controls.Add(this.outputLabel);
             base.Controls.Add(this.outputTextBox);
             base.Controls.Add(this.locateOutput);
+            base.AutoScaleDimensions = new SizeF(6f, 13f);
+            base.AutoScaleMode = AutoScaleMode.Font;
             base.Name = "MergeWindow";
             base.ResumeLayout(false);
             base.PerformLayout();
