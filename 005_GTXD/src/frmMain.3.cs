@@ -491,10 +491,9 @@ namespace G_TXD
 
                 TXDArchive mergeFrom = null;
                 string[] inFiles = mw.archiveFiles();
+                SBProgress.Maximum = inFiles.Length;
                 for (i = 0; i < inFiles.Length; i++)
                 {
-                    // SBProgress.Maximum is not set here, so the value is checked against whatever
-                    // maximum was set last.
                     SBProgress.Value = i;
                     mergeFrom = new TXDArchive(inFiles[i]);
                     mergeFrom.loadFile(renderer.Device, 0);
