@@ -10,9 +10,8 @@ namespace G_TXD
 {
     /// <summary>
     /// Modeless check of a model file against the selected archive: every texture and mask name
-    /// the model's materials use is listed once, marked by whether the archive holds a texture of
-    /// that name (compared in lower case). The marks follow the selected archive each time the
-    /// window is activated.
+    /// the model's materials use is listed once, marked by whether the archive holds it (names
+    /// compared in lower case).
     /// </summary>
     public class DFFCheck : Form
     {
@@ -75,14 +74,15 @@ namespace G_TXD
                             if (material == null || material.Texture == null)
                                 continue;
                             // Strings[0] is the texture name and Strings[1] the mask name.
-                            this.addName(material.Texture.Strings[0], this.parentForm.language.getValue("0160"), seen);
-                            this.addName(material.Texture.Strings[1], this.parentForm.language.getValue("0242"), seen);
+                            this.addName(material.Texture.Strings[0], false, seen);
+                            this.addName(material.Texture.Strings[1], true, seen);
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
+                this.namesListView.Items.Clear();
                 this.infoLabel.Text = this.parentForm.language.getValue("0417") + " " + ex.Message;
                 return;
             }
@@ -94,49 +94,48 @@ namespace G_TXD
             this.markNames();
         }
 
-        private void addName(RWString name, string kind, List<string> seen)
+        private void addName(RWString name, bool mask, List<string> seen)
         {
-            if (name == null || name.Value.Trim() == "" || seen.Contains(name.Value.ToLower() + "|" + kind))
+            if (name == null || name.Value.Trim() == "" || seen.Contains(name.Value.ToLower() + "|" + mask))
                 return;
-            seen.Add(name.Value.ToLower() + "|" + kind);
+            seen.Add(name.Value.ToLower() + "|" + mask);
             ListViewItem item = new ListViewItem(name.Value);
-            item.SubItems.Add(kind);
+            item.SubItems.Add(this.parentForm.language.getValue(mask ? "0242" : "0160"));
+            item.Tag = mask;
             this.namesListView.Items.Add(item);
         }
 
         /// <summary>
-        /// Marks each listed name found in the selected archive and counts them.
+        /// Marks each listed name found in the selected archive and counts them. A mask is also
+        /// found as the alpha name of a texture, since the archive keeps a texture's mask in it.
         /// </summary>
         private void markNames()
         {
-            if (this.modelLabel.Text == "" || this.parentForm.SelectedArchive == -1)
+            if (this.parentForm.SelectedArchive == -1)
                 return;
             Archive archive = this.parentForm.TextureArchives[this.parentForm.SelectedArchive];
             List<string> held = new List<string>();
+            List<string> alphas = new List<string>();
             if (archive.TextureArchive.Textures != null)
             {
                 foreach (TXD.TXDTexture texture in archive.TextureArchive.Textures)
                 {
-                    if (texture != null)
-                        held.Add(texture.LowerTextureName);
+                    if (texture == null)
+                        continue;
+                    held.Add(texture.LowerTextureName);
+                    alphas.Add(texture.LowerAlphaName);
                 }
             }
             int found = 0;
             foreach (ListViewItem item in this.namesListView.Items)
             {
-                bool holds = held.Contains(item.Text.ToLower());
+                bool holds = held.Contains(item.Text.ToLower()) || ((bool)item.Tag && alphas.Contains(item.Text.ToLower()));
                 item.ImageIndex = holds ? 0 : 1;
                 item.ForeColor = holds ? SystemColors.WindowText : Color.Red;
                 if (holds)
                     found++;
             }
             this.infoLabel.Text = found + "/" + this.namesListView.Items.Count + " " + this.parentForm.language.getValue("0418") + " " + archive.Tab.Title;
-        }
-
-        private void DFFCheck_Activated(object sender, EventArgs e)
-        {
-            if (this.parentForm.TextureArchives != null)
-                this.markNames();
         }
 
         private void closeButton_Click(object sender, EventArgs e)
@@ -220,7 +219,6 @@ namespace G_TXD
             base.ShowInTaskbar = false;
             base.StartPosition = FormStartPosition.CenterScreen;
             this.Text = " G-TXD - DFF Check";
-            base.Activated += new EventHandler(this.DFFCheck_Activated);
             base.ResumeLayout(false);
             base.PerformLayout();
         }

@@ -60,19 +60,19 @@ namespace G_TXD.Dialogs
             base.SuspendLayout();
             foreach (string column in new string[] { "Texture", "Alpha used", "Compression", "Platform ID", "Raster Format", "Filter Flags", "Data size", "Bytes Per Pixel" })
             {
-                this.texturesListView.Columns.Add(column, 86);
+                this.texturesListView.Columns.Add(column, 92);
             }
             this.texturesListView.Columns[0].Width = 150;
             this.texturesListView.FullRowSelect = true;
             this.texturesListView.GridLines = true;
             this.texturesListView.Location = new Point(12, 12);
             this.texturesListView.Name = "texturesListView";
-            this.texturesListView.Size = new Size(760, 300);
+            this.texturesListView.Size = new Size(800, 300);
             this.texturesListView.TabIndex = 0;
             this.texturesListView.View = View.Details;
             this.closeButton.Image = Resources.close_16x16;
             this.closeButton.ImageAlign = ContentAlignment.MiddleLeft;
-            this.closeButton.Location = new Point(672, 320);
+            this.closeButton.Location = new Point(712, 320);
             this.closeButton.Name = "closeButton";
             this.closeButton.Size = new Size(100, 24);
             this.closeButton.TabIndex = 1;
@@ -83,7 +83,7 @@ namespace G_TXD.Dialogs
             base.AcceptButton = this.closeButton;
             base.AutoScaleDimensions = new SizeF(6f, 13f);
             base.AutoScaleMode = AutoScaleMode.Font;
-            base.ClientSize = new Size(784, 356);
+            base.ClientSize = new Size(824, 356);
             base.Controls.Add(this.texturesListView);
             base.Controls.Add(this.closeButton);
             base.FormBorderStyle = FormBorderStyle.FixedToolWindow;
