@@ -109,7 +109,7 @@ namespace G_TXD.Tests
         /// </summary>
         public static void Raise(Control target, string method, EventArgs args)
         {
-            typeof(Control).GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, new object[] { args });
+            target.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, new object[] { args });
         }
 
         public static void Click(frmMain main, string item)

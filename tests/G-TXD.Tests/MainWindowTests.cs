@@ -1,8 +1,11 @@
 using System;
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Text;
 using System.Windows.Forms;
+using Microsoft.DirectX.Direct3D;
+using TXD;
 using Xunit;
 
 namespace G_TXD.Tests
@@ -42,8 +45,14 @@ namespace G_TXD.Tests
 
         private void Select(int texture)
         {
+            Open[main.SelectedArchive].unselectAll();
             Open[main.SelectedArchive].ListViewControl.Items[texture].Selected = true;
             Application.DoEvents();
+        }
+
+        private T Control<T>(string name) where T : Control
+        {
+            return Editor.Get<T>(main, name);
         }
 
         private ToolStripMenuItem Item(string name)
@@ -162,6 +171,139 @@ namespace G_TXD.Tests
             File.Delete(one);
             Restart();
             Assert.Equal(new[] { two }, Open.Select(a => a.TextureArchive.ArchiveFile));
+        }
+    
+        [Fact]
+        public void ViewingATextureShowsItsPropertiesMipLevelsAlphaAndPans()
+        {
+            main = Editor.Start(Editor.MakeArchive(dir, "one.txd", "road", "wall:a"));
+            Select(1);
+            Assert.Equal("wall", Control<TextBox>("textureNameTextBox").Text);
+            Assert.Equal("wall_a", Control<TextBox>("alphaNameTextBox").Text);
+            Assert.True(Control<CheckBox>("alphaUsedCheckbox").Checked);
+            Assert.Equal("Wrap", Control<ComboBox>("wrapDropListU").Text);
+            TrackBar slider = Control<TrackBar>("mipMapSlider");
+            Assert.Equal(4, slider.Maximum);
+            Assert.Equal("Mip Map Level 0/4", Control<Label>("mipmapLabel").Text);
+
+            slider.Value = 2;
+            Editor.Raise(slider, "OnScroll", EventArgs.Empty);
+            Assert.Equal("MipMap Display - Level 2/4", Control<Label>("mipmapLabel").Text);
+            Editor.Click(main, "SBDisplayAlpha");
+            int[,] alpha = (int[,])Editor.Get<Texture>(main, "alphaTexture").LockRectangle(typeof(int), 0, LockFlags.None, 16, 16);
+            Assert.Equal(Color.Black.ToArgb(), alpha[0, 0]);
+            Assert.Equal(Color.White.ToArgb(), alpha[0, 15]);
+            Editor.Get<SimpleRenderer>(main, "renderer").render();
+            Assert.Equal(8, Editor.Get<Texture>(main, "MipTexture").GetLevelDescription(0).Width);
+
+            PictureBox view = Control<PictureBox>("renderBox");
+            Editor.Raise(view, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0));
+            Editor.Raise(view, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, 190, 55, 0));
+            Editor.Raise(view, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 190, 55, 0));
+            Editor.Raise(view, "OnMouseMove", new MouseEventArgs(MouseButtons.None, 0, 300, 300, 0));
+            Assert.Equal(20, Editor.Get<int>(main, "xOffset"));
+            Assert.Equal(5, Editor.Get<int>(main, "yOffset"));
+        }
+
+        [Fact]
+        public void EditedPropertiesAreSavedAndReadBack()
+        {
+            string file = Editor.MakeArchive(dir, "one.txd", "road", "wall:a");
+            main = Editor.Start(file);
+            Select(1);
+            Control<TextBox>("textureNameTextBox").Text = "brick";
+            Control<TextBox>("alphaNameTextBox").Text = "brick_a";
+            Control<ComboBox>("wrapDropListU").SelectedIndex = 3;
+            Control<ComboBox>("wrapDropListV").SelectedIndex = 2;
+            Assert.Equal("brick", Open[0].ListViewControl.Items[1].Text);
+            Assert.Equal("5/32", Control<Label>("textureNameCountLabel").Text);
+            Assert.Equal("one*", Open[0].Tab.Title);
+            Select(0);
+            Control<CheckBox>("alphaUsedCheckbox").Checked = true;
+
+            Editor.Click(main, "saveToolStripMenuItem");
+            Assert.Equal("Archive saved", Editor.Status(main));
+            Assert.Equal("one", Open[0].Tab.Title);
+            TXDTexture[] saved = Editor.Read(file).Textures;
+            Assert.Equal(new object[] { "brick", "brick_a", (byte)3, (byte)2 }, new object[] { saved[1].TextureName, saved[1].AlphaName, saved[1].TextureWrapU, saved[1].TextureWrapV });
+            Assert.True(saved[0].UsingAlpha);
+            Assert.Equal(861165636, saved[0].AlphaUsed);
+        }
+
+        [Fact]
+        public void ClosingAnArchiveWithChangesAsksWhetherToSaveThem()
+        {
+            string one = Editor.MakeArchive(dir, "one.txd", "road");
+            string two = Editor.MakeArchive(dir, "two.txd", "sky");
+            main = Editor.Start(one, two);
+            Select(0);
+            Control<TextBox>("textureNameTextBox").Text = "cloud";
+            boxes.Answer = DialogResult.No;
+            Editor.Click(main, "closeToolStripMenuItem");
+            Assert.Equal("Save the changes to this archive?\r\n" + two, boxes.Said.Single());
+            Assert.Equal("sky", Editor.Read(two).Textures[0].TextureName);
+            Assert.Equal(new[] { one }, Open.Select(a => a.TextureArchive.ArchiveFile));
+            Assert.Equal("Archive closed", Editor.Status(main));
+
+            Editor.Click(main, "recent1ToolStripMenuItem");
+            Select(0);
+            Control<TextBox>("textureNameTextBox").Text = "cloud";
+            boxes.Answer = DialogResult.Yes;
+            Editor.Click(main, "closeToolStripMenuItem");
+            Assert.Equal("cloud", Editor.Read(two).Textures[0].TextureName);
+        }
+
+        [Fact]
+        public void LeavingWithSeveralChangedArchivesOffersThemAllToSave()
+        {
+            string one = Editor.MakeArchive(dir, "one.txd", "road");
+            string two = Editor.MakeArchive(dir, "two.txd", "sky");
+            main = Editor.Start(one, two);
+            Select(0);
+            Control<TextBox>("textureNameTextBox").Text = "cloud";
+            main.SelectedArchive = 0;
+            Select(0);
+            Control<TextBox>("textureNameTextBox").Text = "lane";
+            boxes.Press = "allButton";
+            Editor.Click(main, "exitToolStripMenuItem");
+            Assert.Equal(new[] { "SaveWindow" }, boxes.Said);
+            Assert.Equal("lane", Editor.Read(one).Textures[0].TextureName);
+            Assert.Equal("cloud", Editor.Read(two).Textures[0].TextureName);
+            Assert.Contains("recent=2", File.ReadAllText(Editor.SettingsFile, Encoding.Unicode));
+        }
+
+        [Fact]
+        public void GameVersionSetFromTheMenuAndTheStatusBarIsSaved()
+        {
+            string one = Editor.MakeArchive(dir, "one.txd", "road");
+            main = Editor.Start(one);
+            Editor.Click(main, "gTA3ToolStripMenuItem");
+            Assert.Equal((int)GameTypeEnum.GTA3, Open[0].TextureArchive.GameType);
+            Assert.Equal("Game version set", Editor.Status(main));
+            Editor.Click(main, "SBGameVice");
+            boxes.FilePath = Path.Combine(dir, "three.txd");
+            Editor.Click(main, "saveAsToolStripMenuItem");
+            Assert.Equal((int)GameTypeEnum.GTAVC, Editor.Read(boxes.FilePath).GameType);
+            Assert.Equal((int)GameTypeEnum.SA, Editor.Read(one).GameType);
+            Assert.Equal("three", Open[0].Tab.Title);
+            Assert.Equal(boxes.FilePath, Item("recent1ToolStripMenuItem").Text);
+
+            Editor.Click(main, "sanAndreasToolStripMenuItem");
+            Editor.Click(main, "saveAllToolStripMenuItem");
+            Assert.Equal("1 archive(s) saved", Editor.Status(main));
+            Assert.Equal((int)GameTypeEnum.SA, Editor.Read(boxes.FilePath).GameType);
+        }
+
+        [Fact]
+        public void TheDebugMenuShowsWhenTheSettingsAskAndDeletesTheRecentFiles()
+        {
+            string one = Editor.MakeArchive(dir, "one.txd", "road");
+            main = Editor.Start(one);
+            main.settings.setValue("debug", "true");
+            Restart();
+            Assert.True(Item("debugToolStripMenuItem").Visible);
+            Editor.Click(main, "deleteRecentFilesToolStripMenuItem");
+            Assert.False(File.Exists(one));
         }
     }
 }
