@@ -98,6 +98,8 @@ namespace G_TXD.Tests
             Assert.True(Item("plainToolStripMenuItem").Checked);
             Assert.False(Item("blackToolStripMenuItem").Checked);
             Assert.Equal(700, main.Width);
+            Editor.Click(main, "resetToolStripMenuItem");
+            Assert.Equal(870, main.Width);
         }
 
         [Fact]
