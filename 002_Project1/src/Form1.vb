@@ -10,12 +10,13 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The load thread shows the hidden buttons and the progress bar. Their windows are made here,
-        ' so that their clicks and painting are handled on this window's thread, not on the load thread.
+        ' The load thread shows the hidden buttons. Their windows are made here, so that their clicks
+        ' are handled on this window's thread. The progress bar, which the load thread repaints at each
+        ' step, is left to be made and painted by that thread alone.
         Dim ctl As Control
         Dim hWnd As IntPtr
         For Each ctl In Me.Controls
-            hWnd = ctl.Handle
+            If ctl IsNot pbrDecompile Then hWnd = ctl.Handle
         Next
         ' The load thread waits for blnRestart and blnRestartC. It runs once, in the background, so
         ' that closing this window ends the program.

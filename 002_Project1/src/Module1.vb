@@ -204,7 +204,7 @@ A:      If blnRestart Then
             blnRestartC = False
             GoTo Recompile
         Else
-            Application.DoEvents()
+            Thread.Sleep(1)
             GoTo A
             'If there is a change in working dir
         End If
