@@ -235,25 +235,26 @@ namespace G_TXD
 			// Drag and drop, for now txd archives, txt builder lists and jpg/bmp/tga/dds/png images
 			bool textureFound = false;
 			string[] fileList = (string[]) e.Data.GetData(DataFormats.FileDrop);
+			string[] files = (string[]) fileList.Clone();
 			for(int i = 0 ; i < fileList.Length ; i++)
 			{
-				// The path is lowercased in place, so the extension checks are case-insensitive
-				// and AddTextureWindow receives the lowercased paths.
+				// The path is lowercased in place, so the extension checks are case-insensitive;
+				// the files themselves are opened by their own paths (files holds them).
 				fileList[i] = fileList[i].ToLower();
 				if(fileList[i].EndsWith(".txd"))
 				{
-					this.openFileCheck(fileList[i]);
+					this.openFileCheck(files[i]);
 				}
 				else if(fileList[i].EndsWith(".txt"))
 				{
-					addTXDBuilderList(fileList[i]);
+					addTXDBuilderList(files[i]);
 				}
 					// If not a txd and there was no texture earlier
 					// If the file is a supported image format, then flag it up.
 				else if(!textureFound)
 				{
 					// One supported image is enough to open the dialog, and it opens once per
-					// drop. It is given the whole fileList, including .txd, .txt and unsupported
+					// drop. It is given every dropped file, including .txd, .txt and unsupported
 					// entries.
 					if(fileList[i].EndsWith(".jpg") || fileList[i].EndsWith(".bmp") || fileList[i].EndsWith(".tga") || fileList[i].EndsWith(".dds") || fileList[i].EndsWith(".png"))
 					{
@@ -265,7 +266,7 @@ namespace G_TXD
 			// Open the dialog if a valid file type was found and it all goes ok.
 			if(textureFound)
 			{
-				AddTextureWindow addDialog = new AddTextureWindow(this, fileList);
+				AddTextureWindow addDialog = new AddTextureWindow(this, files);
 				addDialog.ShowDialog();
 				this.Focus();
 				// Only an Indicator of 1 applies the dialog's textures. Any other value leaves the
