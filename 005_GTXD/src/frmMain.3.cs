@@ -113,7 +113,7 @@ namespace G_TXD
             txdArchives[archivesTabControl.SelectedIndex].reselectItems();
         }
 
-        private void addTextures()
+        private void addTextures(bool inTemplates = false)
         {
             AddTextureWindow atw;
 
@@ -121,7 +121,7 @@ namespace G_TXD
             { return; }
 
             atw = new AddTextureWindow(this, null);
-            atw.InTemplates = false;
+            atw.InTemplates = inTemplates;
             atw.ShowDialog();
 
             if (atw.Indicator == 1)
@@ -461,7 +461,7 @@ namespace G_TXD
 
         private void addFromTemplates()
         {
-            addTextures();
+            addTextures(true);
         }
 
         private void mergeArchives()
