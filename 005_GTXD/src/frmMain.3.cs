@@ -437,9 +437,10 @@ namespace G_TXD
                     // and only the mask is skipped.
                     if (!isInsideFolder(templatesFolder, alphaPath))
                     { continue; }
-                    // generateAlpha works from the selection, so this texture is selected before
-                    // the call. alphaTexture then holds its result.
+                    // generateAlpha works on selectedTexture, so this texture is selected and made
+                    // selectedTexture before the call. alphaTexture then holds its result.
                     txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[selT[i]].Selected = true;
+                    selectedTexture = selT[i];
                     generateAlpha();
                     TextureLoader.Save(alphaPath,
                                        ImageFileFormat.Bmp, alphaTexture);

@@ -61,6 +61,7 @@ namespace G_TXD
                 try
                 {
                     txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].Selected = true;
+                    selectedTexture = txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i];
 
                     generateAlpha();
                     // The loop index i goes into both temp file names, so each selected texture
@@ -429,6 +430,7 @@ namespace G_TXD
                 if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[items[i]].UsingAlpha)
                 {
                     txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[items[i]].Selected = true;
+                    selectedTexture = items[i];
 
                     generateAlpha();
                     TextureLoader.Save(directory + "\\" + Path.GetFileName(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
@@ -604,6 +606,7 @@ namespace G_TXD
                             || txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[items[i]].DXTCNumber == 9)
                         {
                             txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[items[i]].Selected = true;
+                            selectedTexture = items[i];
 
                             // Finally, save the image!
                             generateAlpha();
@@ -725,6 +728,7 @@ namespace G_TXD
                         if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[items[i]].UsingAlpha)
                         {
                             txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[items[i]].Selected = true;
+                            selectedTexture = items[i];
 
                             generateAlpha();
                             TextureLoader.Save(folderBrowserDialog1.SelectedPath + "\\" + Path.GetFileName(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
