@@ -651,7 +651,7 @@ namespace G_TXD
                                        ImageFileFormat.Bmp, txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage);
                     // The editor runs without being waited on. The message box below is what holds
                     // the flow until the user has saved in the editor.
-                    Process.Start(settings.getValue("imageEditor"), Application.StartupPath + "\\temp\\edit_temp_" + i.ToString() + ".bmp");
+                    Process.Start(settings.getValue("imageEditor"), Path.Combine(Application.StartupPath, "temp", "edit_temp_" + i.ToString() + ".bmp"));
                     DialogResult dr = MessageBox.Show(language.getValue("0195") + "\r\n" + language.getValue("0203"),
                                       "G-TXD - " + language.getValue("0204"), MessageBoxButtons.OKCancel, MessageBoxIcon.Question);
                     if (dr != DialogResult.Cancel)

@@ -73,7 +73,7 @@ namespace G_TXD
 
                     // Process.Start throws Win32Exception when the configured editor cannot be
                     // launched. That exception is caught below and stops the whole loop.
-                    Process.Start(settings.getValue("imageEditor"), Application.StartupPath + "\\temp\\edit_temp_" + i + ".bmp");
+                    Process.Start(settings.getValue("imageEditor"), Path.Combine(Application.StartupPath, "temp", "edit_temp_" + i + ".bmp"));
 
                     // This dialog is what pauses the loop while the user edits in the external
                     // program. OK, or anything other than Cancel, means the edited files on disk
