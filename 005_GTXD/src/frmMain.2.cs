@@ -685,9 +685,10 @@ namespace G_TXD
                     AddingTexture newTexture;
                     if (replaceWindow.UseOriginalAlpha)
                     {
-                        // The texture is selected first because generateAlpha works on the current
-                        // selection.
+                        // generateAlpha works on the selected texture, so this one is selected and made
+                        // selectedTexture first (selecting an item already selected raises no event).
                         txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[selectedItems[sve]].Selected = true;
+                        selectedTexture = selectedItems[sve];
                         generateAlpha();
                         // The original alpha is saved to temp.bmp in the working directory and
                         // used as the alpha source for the replacement.
