@@ -198,7 +198,20 @@ namespace TXD
 			/// </summary>
 			public void checkRasterFormat(int index)
 			{
-				setRasterFormat(textures[index]);
+				TXDTexture texture = textures[index];
+				// A 32-bit texture without an alpha byte that now uses alpha (add alpha, alpha used)
+				// is kept with its alpha byte from here on.
+				if(texture.UsingAlpha && texture.TextureFormat == Format.X8R8G8B8)
+				{
+					Texture image = new Texture(device, texture.Width, texture.Height, texture.MipMaps, Usage.None, Format.A8R8G8B8, Pool.Managed);
+					for(int level = 0; level < texture.MipMaps; level++)
+					{
+						SurfaceLoader.FromSurface(image.GetSurfaceLevel(level), texture.TextureImage.GetSurfaceLevel(level), Filter.None, 0);
+					}
+					texture.TextureImage = image;
+					texture.TextureFormat = Format.A8R8G8B8;
+				}
+				setRasterFormat(texture);
 			}
 
 			private static void setRasterFormat(TXDTexture texture)

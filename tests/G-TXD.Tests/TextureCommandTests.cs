@@ -418,7 +418,7 @@ namespace G_TXD.Tests
         [Fact]
         public void AnAlphaMaskOfTheTexturesSizeIsAddedAndAnotherSizeRefused()
         {
-            string file = Make("one.txd", 1, "leaf", "bark");
+            string file = Make("one.txd", 0, "leaf", "bark");
             main = Editor.Start(file);
             string small = Image("small_m.png", 8, 8, Color.Empty, true);
             replies.Then(Path.Combine(dir, "bark_m.png")).Then(small);
