@@ -1,10 +1,8 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Text;
 using System.Windows.Forms;
 using G_TXD.Dialogs;
@@ -18,39 +16,8 @@ namespace G_TXD.Tests
     /// it: its controls set, then a button pressed.
     /// </summary>
     [Collection("editor")]
-    public class DialogTests : IDisposable
+    public class DialogTests : EditorTest
     {
-        private readonly string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
-        private readonly Answers answers = new Answers();
-        private frmMain main;
-
-        public DialogTests()
-        {
-            Editor.FreshSettings();
-            Directory.CreateDirectory(dir);
-        }
-
-        public void Dispose()
-        {
-            if (main != null && !main.IsDisposed)
-                main.Close();
-            answers.Dispose();
-            Directory.Delete(dir, true);
-        }
-
-        /// <summary>
-        /// A field of the object or of a class it is built on.
-        /// </summary>
-        private static T Field<T>(object owner, string name)
-        {
-            for (Type type = owner.GetType(); ; type = type.BaseType)
-            {
-                FieldInfo field = type.GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance);
-                if (field != null)
-                    return (T)field.GetValue(owner);
-            }
-        }
-
         private static void Press(Form window, string button)
         {
             Field<Button>(window, button).PerformClick();
@@ -65,11 +32,6 @@ namespace G_TXD.Tests
             ListBox list = Field<ListBox>(window, "filesListBox");
             list.Items.AddRange(files);
             list.SelectedIndex = 0;
-        }
-
-        private string Say(string key)
-        {
-            return main.language.getValue(key);
         }
 
         private void Select(params int[] textures)
@@ -112,17 +74,17 @@ namespace G_TXD.Tests
         public void NewArchiveIsWrittenInTheChosenVersionAndCancelWritesNothing()
         {
             main = Editor.Start();
-            answers.File = Path.Combine(dir, "new.txd");
-            answers.On<FormatWindow>(w => { Field<RadioButton>(w, "rbVersion1").Checked = true; Press(w, "goButton"); });
+            string file = Path.Combine(dir, "new.txd");
+            replies.Then(file).Then<FormatWindow>(w => { Field<RadioButton>(w, "rbVersion1").Checked = true; Press(w, "goButton"); });
             Editor.Click(main, "newToolStripMenuItem");
-            Assert.Equal(268697599, Editor.Read(answers.File).GameType);
+            Assert.Equal(268697599, Editor.Read(file).GameType);
             Assert.Single(main.TextureArchives);
             Assert.Equal(Say("0052"), Editor.Status(main));
 
-            answers.File = Path.Combine(dir, "cancelled.txd");
-            answers.On<FormatWindow>(w => Press(w, "cancelButton"));
+            string cancelled = Path.Combine(dir, "cancelled.txd");
+            replies.Then(cancelled).Then<FormatWindow>(w => Press(w, "cancelButton"));
             Editor.Click(main, "newToolStripMenuItem");
-            Assert.False(File.Exists(answers.File));
+            Assert.False(File.Exists(cancelled));
             Assert.Equal(Say("0053"), Editor.Status(main));
         }
 
@@ -135,7 +97,7 @@ namespace G_TXD.Tests
             main = Editor.Start(file);
             Select(0, 1, 2);
             string secondShowing = null;
-            answers.On<ReplaceWindow>(w =>
+            replies.Then<ReplaceWindow>(w =>
             {
                 Field<TextBox>(w, "textureFileTextBox").Text = blue;
                 Field<RadioButton>(w, "rbAlphaFile").Checked = true;
@@ -144,7 +106,7 @@ namespace G_TXD.Tests
                 Field<RadioButton>(w, "rbDXT3").Checked = true;
                 Press(w, "goButton");
             });
-            answers.On<ReplaceWindow>(w =>
+            replies.Then<ReplaceWindow>(w =>
             {
                 secondShowing = w.TextureFile;
                 Field<TextBox>(w, "textureFileTextBox").Text = blue;
@@ -152,7 +114,7 @@ namespace G_TXD.Tests
                 Field<RadioButton>(w, "rb32Bit").Checked = true;
                 Press(w, "goButton");
             });
-            answers.On<ReplaceWindow>(w => Press(w, "cancelButton"));
+            replies.Then<ReplaceWindow>(w => Press(w, "cancelButton"));
             Editor.Click(main, "replaceToolStripMenuItem");
             Editor.Click(main, "saveToolStripMenuItem");
 
@@ -174,12 +136,12 @@ namespace G_TXD.Tests
             string two = Editor.MakeArchive(dir, "two.txd", "road");
             string output = Directory.CreateDirectory(Path.Combine(dir, "out")).FullName;
             main = Editor.Start();
-            answers.On<ConverterWindow>(w => { List(w, one); Press(w, "goButton"); });
+            replies.Then<ConverterWindow>(w => { List(w, one); Press(w, "goButton"); });
             Editor.Click(main, "archiveConverterToolStripMenuItem");
             Assert.Equal(134283263, Editor.Read(one).GameType);
             Assert.Equal(Say("0269"), Editor.Status(main));
 
-            answers.On<ConverterWindow>(w =>
+            replies.Then<ConverterWindow>(w =>
             {
                 List(w, two);
                 Field<RadioButton>(w, "rbVersion1").Checked = true;
@@ -191,7 +153,7 @@ namespace G_TXD.Tests
             Assert.Equal(268697599, Editor.Read(Path.Combine(output, "two.txd")).GameType);
             Assert.Equal((int)GameTypeEnum.SA, Editor.Read(two).GameType);
 
-            answers.On<ConverterWindow>(w => { List(w, two); Press(w, "cancelButton"); });
+            replies.Then<ConverterWindow>(w => { List(w, two); Press(w, "cancelButton"); });
             Editor.Click(main, "archiveConverterToolStripMenuItem");
             Assert.Equal((int)GameTypeEnum.SA, Editor.Read(two).GameType);
             Assert.Equal(Say("0267"), Editor.Status(main));
@@ -203,9 +165,9 @@ namespace G_TXD.Tests
             string[] inputs = { Editor.MakeArchive(dir, "one.txd", "wall:a", "road"), Editor.MakeArchive(dir, "two.txd", "sky"), Editor.MakeArchive(dir, "three.txd", "sea") };
             string merged = Path.Combine(dir, "merged.txd");
             main = Editor.Start();
-            answers.On<ConverterWindow>(w => { List(w, inputs[0]); Press(w, "goButton"); });
+            replies.Then<ConverterWindow>(w => { List(w, inputs[0]); Press(w, "goButton"); });
             Editor.Click(main, "archiveConverterToolStripMenuItem");
-            answers.On<MergeWindow>(w =>
+            replies.Then<MergeWindow>(w =>
             {
                 Field<RadioButton>(w, "rbVersion1").Checked = true;
                 w.outputFile = merged;
@@ -216,7 +178,7 @@ namespace G_TXD.Tests
             Assert.Equal(268697599, Editor.Read(merged).GameType);
             Assert.Equal(new[] { "wall", "road", "sky", "sea" }, main.TextureArchives.Single().TextureArchive.Textures.Select(t => t.TextureName));
 
-            answers.On<MergeWindow>(w => Press(w, "cancelButton"));
+            replies.Then<MergeWindow>(w => Press(w, "cancelButton"));
             Editor.Click(main, "archiveMergeToolStripMenuItem");
             Assert.Single(main.TextureArchives);
             Assert.Equal(Say("0268"), Editor.Status(main));
@@ -233,7 +195,7 @@ namespace G_TXD.Tests
             Select(0);
             foreach (string text in new[] { "3", "x", "0", null })
             {
-                answers.On<NumberWindow>(w =>
+                replies.Then<NumberWindow>(w =>
                 {
                     Field<TextBox>(w, "numberTextBox").Text = text;
                     Press(w, text == null ? "cancelButton" : "goButton");
@@ -266,7 +228,7 @@ namespace G_TXD.Tests
             Assert.Equal(new[] { 1 }, main.TextureArchives[1].ListViewControl.SelectedIndices.Cast<int>());
             Assert.Empty(main.TextureArchives[0].ListViewControl.SelectedIndices);
 
-            answers.On<NumberWindow>(w => { Field<TextBox>(w, "numberTextBox").Text = "2"; Press(w, "goButton"); });
+            replies.Then<NumberWindow>(w => { Field<TextBox>(w, "numberTextBox").Text = "2"; Press(w, "goButton"); });
             Press(search, "mipMapsButton");
             Assert.Equal(2, main.TextureArchives[1].TextureArchive.Textures[1].MipMaps);
             Assert.Equal(5, main.TextureArchives[0].TextureArchive.Textures[1].MipMaps);
@@ -313,13 +275,14 @@ namespace G_TXD.Tests
             main = Editor.Start(Editor.MakeArchive(dir, "one.txd", "wall:a", "road"));
             DFFCheck check = Modeless<DFFCheck>("dFFToolStripMenuItem");
             ListView names = Field<ListView>(check, "namesListView");
-            answers.File = Model("car.dff", "wall:wall_a", "Road:", "door:doorm", "road:");
+            replies.Then(Model("car.dff", "wall:wall_a", "Road:", "door:doorm", "road:"));
             Press(check, "openButton");
             Assert.Equal(new[] { "wall/0", "wall_a/0", "Road/0", "door/1", "doorm/1" }, names.Items.Cast<ListViewItem>().Select(i => i.Text + "/" + i.ImageIndex));
             Assert.Equal(dir, main.settings.getValue("lastDFFAdd").TrimEnd('/', '\\'));
 
-            answers.File = Path.Combine(dir, "broken.dff");
-            File.WriteAllBytes(answers.File, File.ReadAllBytes(Path.Combine(dir, "car.dff")).Take(200).ToArray());
+            string broken = Path.Combine(dir, "broken.dff");
+            replies.Then(broken);
+            File.WriteAllBytes(broken, File.ReadAllBytes(Path.Combine(dir, "car.dff")).Take(200).ToArray());
             Press(check, "openButton");
             Assert.Empty(names.Items);
             Assert.StartsWith(Say("0417"), Field<Label>(check, "infoLabel").Text);
@@ -331,7 +294,7 @@ namespace G_TXD.Tests
         {
             main = Editor.Start(Editor.MakeArchive(dir, "one.txd", "wall:a", "road"));
             string[][] rows = null;
-            answers.On<DebugControl>(w =>
+            replies.Then<DebugControl>(w =>
             {
                 rows = Field<ListView>(w, "texturesListView").Items.Cast<ListViewItem>().Select(i => i.SubItems.Cast<ListViewItem.ListViewSubItem>().Select(s => s.Text).ToArray()).ToArray();
                 Press(w, "closeButton");
@@ -339,79 +302,6 @@ namespace G_TXD.Tests
             Editor.Click(main, "advancedFuckAboutToolStripMenuItem");
             TXDTexture[] textures = main.TextureArchives[0].TextureArchive.Textures;
             Assert.Equal(textures.Select(t => new[] { t.TextureName, t.AlphaUsed.ToString(), t.DXTCNumber.ToString(), t.PlatformID.ToString(), t.RasterFormat.ToString(), t.FilterFlags.ToString(), t.DataSize3.ToString(), t.BytesPerPixel.ToString() }), rows);
-        }
-    }
-
-    /// <summary>
-    /// Answers the modal windows the editor opens, from a timer that ticks inside their modal loop:
-    /// a window of a type given to On gets the next answer queued for it, a file dialog gets File
-    /// typed in and accepted, and any other box is closed. Each showing gets one queued answer; an
-    /// answer that throws is reported when the test ends.
-    /// </summary>
-    class Answers : IDisposable
-    {
-        private readonly Timer timer = new Timer { Interval = 50 };
-        private readonly Dictionary<Type, Queue<Action<Form>>> queued = new Dictionary<Type, Queue<Action<Form>>>();
-        private readonly List<Form> answered = new List<Form>();
-        private Exception failure;
-        public string File;
-
-        public Answers()
-        {
-            timer.Tick += delegate { Answer(); };
-            timer.Start();
-        }
-
-        public void On<T>(Action<T> answer) where T : Form
-        {
-            if (!queued.ContainsKey(typeof(T)))
-                queued[typeof(T)] = new Queue<Action<Form>>();
-            queued[typeof(T)].Enqueue(f => answer((T)f));
-        }
-
-        private void Answer()
-        {
-            foreach (Form box in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !answered.Contains(f)).ToArray())
-            {
-                Button accept = All(box).OfType<Button>().FirstOrDefault(b => b.Text == "Open" || b.Text == "Save");
-                if (queued.ContainsKey(box.GetType()) && queued[box.GetType()].Count > 0)
-                {
-                    answered.Add(box);
-                    EventHandler hidden = null;
-                    hidden = delegate { answered.Remove(box); box.VisibleChanged -= hidden; };
-                    box.VisibleChanged += hidden;
-                    try
-                    {
-                        queued[box.GetType()].Dequeue()(box);
-                    }
-                    catch (Exception e)
-                    {
-                        failure = e;
-                    }
-                    // An answer that failed or left the window open closes it, so no test hangs.
-                    if (box.DialogResult == DialogResult.None)
-                        box.DialogResult = DialogResult.Cancel;
-                }
-                else if (accept != null)
-                {
-                    All(box).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = File;
-                    accept.PerformClick();
-                }
-                else
-                    box.DialogResult = DialogResult.No;
-            }
-        }
-
-        private static IEnumerable<Control> All(Control parent)
-        {
-            return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
-        }
-
-        public void Dispose()
-        {
-            timer.Dispose();
-            if (failure != null)
-                throw failure;
         }
     }
 }

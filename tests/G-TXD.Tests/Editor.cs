@@ -148,58 +148,140 @@ namespace G_TXD.Tests
     }
 
     /// <summary>
-    /// Answers the modal boxes the editor opens, from a timer that ticks inside their modal loop,
-    /// and keeps what each said (Mono's message box keeps its text in msgbox_text, other boxes are
-    /// named by their type). A file dialog gets FilePath typed in and is accepted; a box with a
-    /// button named Press has it clicked; any other box is closed with Answer.
+    /// What each test of the editor starts from: fresh settings, a folder of its own and Replies for
+    /// the modal windows; the editor it started is closed after it.
     /// </summary>
-    class ModalBoxes : IDisposable
+    public abstract class EditorTest : IDisposable
     {
-        private readonly Timer timer = new Timer { Interval = 100 };
-        public readonly List<string> Said = new List<string>();
-        public DialogResult Answer = DialogResult.Yes;
-        public string FilePath;
-        public string Press;
+        protected readonly string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
+        protected readonly Replies replies = new Replies();
+        protected frmMain main;
 
-        public ModalBoxes(Form main)
+        protected EditorTest()
         {
-            timer.Tick += delegate { Close(main); };
+            Editor.FreshSettings();
+            Directory.CreateDirectory(dir);
+        }
+
+        public virtual void Dispose()
+        {
+            if (main != null && !main.IsDisposed)
+                main.Close();
+            Directory.Delete(dir, true);
+            replies.Dispose();
+        }
+
+        protected string Say(string key)
+        {
+            return main.language.getValue(key);
+        }
+
+        /// <summary>
+        /// A field of the object or of a class it is built on.
+        /// </summary>
+        protected static T Field<T>(object owner, string name)
+        {
+            for (Type type = owner.GetType(); ; type = type.BaseType)
+            {
+                FieldInfo field = type.GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance);
+                if (field != null)
+                    return (T)field.GetValue(owner);
+            }
+        }
+    }
+
+    /// <summary>
+    /// Answers the modal windows the editor opens, from a timer that ticks inside their modal loop,
+    /// each showing with the next reply queued (given once the tick is over, so that a window the
+    /// reply opens is answered in its own loop): a DialogResult closes a message box (whose text is
+    /// kept in Said), a path is typed into a file dialog and accepted ("" accepts a folder dialog as
+    /// it stands), an action does what a user does in any other window (Then&lt;T&gt;: a window of
+    /// type T). With nothing queued a window is cancelled, and so is one still open 10 seconds after
+    /// its reply, or at once when its reply throws; the first such throw is reported when the test ends.
+    /// </summary>
+    public class Replies : IDisposable
+    {
+        private readonly Timer timer = new Timer { Interval = 50 };
+        public readonly Queue<object> Waiting = new Queue<object>();
+        public readonly List<string> Said = new List<string>();
+        private readonly Dictionary<Form, int> answered = new Dictionary<Form, int>();
+        private Exception failure;
+
+        public Replies()
+        {
+            timer.Tick += delegate { Answer(); };
             timer.Start();
         }
 
-        private void Close(Form main)
+        public Replies Then(object reply)
         {
-            foreach (Form box in Application.OpenForms.Cast<Form>().Where(f => f != main && f.Modal).ToArray())
+            Waiting.Enqueue(reply);
+            return this;
+        }
+
+        public Replies Then<T>(Action<T> reply) where T : Form
+        {
+            return Then((object)(Action<Form>)(f => reply((T)f)));
+        }
+
+        private void Answer()
+        {
+            foreach (Form box in answered.Keys.ToArray().Where(f => ++answered[f] == 200).ToArray())
+                box.DialogResult = DialogResult.Cancel;
+            foreach (Form box in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !answered.ContainsKey(f)).ToArray())
             {
+                answered[box] = 0;
+                box.VisibleChanged += delegate { answered.Remove(box); };
+                object reply = Waiting.Count > 0 ? Waiting.Dequeue() : DialogResult.Cancel;
                 FieldInfo text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-                Said.Add(text == null ? box.GetType().Name : (string)text.GetValue(box));
-                Control[] named = Press == null ? new Control[0] : box.Controls.Find(Press, true);
-                Button accept = All(box).OfType<Button>().FirstOrDefault(b => b.Text == "Open" || b.Text == "Save");
-                if (accept != null)
+                if (text != null)
+                    Said.Add((string)text.GetValue(box));
+                box.BeginInvoke((MethodInvoker)delegate { Give(box, reply); });
+            }
+        }
+
+        private void Give(Form box, object reply)
+        {
+            try
+            {
+                if (reply is string)
                 {
-                    All(box).OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = FilePath;
-                    accept.PerformClick();
+                    ComboBox name = All(box).OfType<ComboBox>().FirstOrDefault(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown);
+                    if (name != null)
+                        name.Text = (string)reply;
+                    // Mono's file view makes thumbnails of a folder's images on a thread that holds a
+                    // lock while it waits for this thread, and closing the dialog waits for that lock:
+                    // the lock is taken first, running what the thread waits for.
+                    Control view = All(box).FirstOrDefault(c => c.GetType().Name == "MWFFileView");
+                    object thumbnails = view == null ? null : Editor.Get<object>(view, "thumbCreator");
+                    object busy = thumbnails == null ? new object() : Editor.Get<object>(thumbnails, "lockobject");
+                    while (!System.Threading.Monitor.TryEnter(busy))
+                        Application.DoEvents();
+                    All(box).OfType<Button>().First(b => b.Text == "Open" || b.Text == "Save" || b.Text == "OK").PerformClick();
+                    System.Threading.Monitor.Exit(busy);
                 }
-                else if (named.Length > 0)
-                    ((Button)named[0]).PerformClick();
+                else if (reply is DialogResult)
+                    box.DialogResult = (DialogResult)reply;
                 else
-                    box.DialogResult = Answer;
+                    ((Action<Form>)reply)(box);
+            }
+            catch (Exception e)
+            {
+                failure = failure ?? e;
+                box.DialogResult = DialogResult.Cancel;
             }
         }
 
         private static IEnumerable<Control> All(Control parent)
         {
-            foreach (Control child in parent.Controls)
-            {
-                yield return child;
-                foreach (Control grandChild in All(child))
-                    yield return grandChild;
-            }
+            return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
         }
 
         public void Dispose()
         {
             timer.Dispose();
+            if (failure != null)
+                throw failure;
         }
     }
 }

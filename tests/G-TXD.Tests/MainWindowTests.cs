@@ -11,26 +11,12 @@ using Xunit;
 namespace G_TXD.Tests
 {
     [Collection("editor")]
-    public class MainWindowTests : IDisposable
+    public class MainWindowTests : EditorTest
     {
-        private readonly string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
-        private frmMain main;
-        private ModalBoxes boxes;
-
-        public MainWindowTests()
+        public override void Dispose()
         {
-            Editor.FreshSettings();
-            Directory.CreateDirectory(dir);
-            boxes = new ModalBoxes(null);
-        }
-
-        public void Dispose()
-        {
-            if (main != null && !main.IsDisposed)
-                main.Close();
-            boxes.Dispose();
             File.Delete(Path.Combine(Editor.Home, "language", "testish.lng"));
-            Directory.Delete(dir, true);
+            base.Dispose();
         }
 
         private Archive[] Open
@@ -121,7 +107,7 @@ namespace G_TXD.Tests
             main = Editor.Start();
             main.settings.setValue("language", "gone.lng");
             Restart();
-            Assert.Contains("Your language file is missing, Please use update to download langauge files", boxes.Said);
+            Assert.Contains("Your language file is missing, Please use update to download langauge files", replies.Said);
         }
     
         [Fact]
@@ -129,7 +115,7 @@ namespace G_TXD.Tests
         {
             string file = Editor.MakeArchive(dir, "one.txd", "wall:a", "road");
             main = Editor.Start();
-            boxes.FilePath = file;
+            replies.Then(file).Then(file);
             Editor.Click(main, "openToolStripMenuItem");
             Assert.Equal("Archive opened", Editor.Status(main));
             Assert.Equal(new[] { "wall", "road" }, Open[0].ListViewControl.Items.Cast<ListViewItem>().Select(i => i.Text));
@@ -240,9 +226,9 @@ namespace G_TXD.Tests
             main = Editor.Start(one, two);
             Select(0);
             Control<TextBox>("textureNameTextBox").Text = "cloud";
-            boxes.Answer = DialogResult.No;
+            replies.Then(DialogResult.No);
             Editor.Click(main, "closeToolStripMenuItem");
-            Assert.Equal("Save the changes to this archive?\r\n" + two, boxes.Said.Single());
+            Assert.Equal("Save the changes to this archive?\r\n" + two, replies.Said.Single());
             Assert.Equal("sky", Editor.Read(two).Textures[0].TextureName);
             Assert.Equal(new[] { one }, Open.Select(a => a.TextureArchive.ArchiveFile));
             Assert.Equal("Archive closed", Editor.Status(main));
@@ -250,7 +236,7 @@ namespace G_TXD.Tests
             Editor.Click(main, "recent1ToolStripMenuItem");
             Select(0);
             Control<TextBox>("textureNameTextBox").Text = "cloud";
-            boxes.Answer = DialogResult.Yes;
+            replies.Then(DialogResult.Yes);
             Editor.Click(main, "closeToolStripMenuItem");
             Assert.Equal("cloud", Editor.Read(two).Textures[0].TextureName);
         }
@@ -266,9 +252,10 @@ namespace G_TXD.Tests
             main.SelectedArchive = 0;
             Select(0);
             Control<TextBox>("textureNameTextBox").Text = "lane";
-            boxes.Press = "allButton";
+            replies.Then<SaveWindow>(w => Field<Button>(w, "allButton").PerformClick());
             Editor.Click(main, "exitToolStripMenuItem");
-            Assert.Equal(new[] { "SaveWindow" }, boxes.Said);
+            Assert.Empty(replies.Waiting);
+            Assert.Empty(replies.Said);
             Assert.Equal("lane", Editor.Read(one).Textures[0].TextureName);
             Assert.Equal("cloud", Editor.Read(two).Textures[0].TextureName);
             Assert.Contains("recent=2", File.ReadAllText(Editor.SettingsFile, Encoding.Unicode));
@@ -283,17 +270,18 @@ namespace G_TXD.Tests
             Assert.Equal((int)GameTypeEnum.GTA3, Open[0].TextureArchive.GameType);
             Assert.Equal("Game version set", Editor.Status(main));
             Editor.Click(main, "SBGameVice");
-            boxes.FilePath = Path.Combine(dir, "three.txd");
+            string three = Path.Combine(dir, "three.txd");
+            replies.Then(three);
             Editor.Click(main, "saveAsToolStripMenuItem");
-            Assert.Equal((int)GameTypeEnum.GTAVC, Editor.Read(boxes.FilePath).GameType);
+            Assert.Equal((int)GameTypeEnum.GTAVC, Editor.Read(three).GameType);
             Assert.Equal((int)GameTypeEnum.SA, Editor.Read(one).GameType);
             Assert.Equal("three", Open[0].Tab.Title);
-            Assert.Equal(boxes.FilePath, Item("recent1ToolStripMenuItem").Text);
+            Assert.Equal(three, Item("recent1ToolStripMenuItem").Text);
 
             Editor.Click(main, "sanAndreasToolStripMenuItem");
             Editor.Click(main, "saveAllToolStripMenuItem");
             Assert.Equal("1 archive(s) saved", Editor.Status(main));
-            Assert.Equal((int)GameTypeEnum.SA, Editor.Read(boxes.FilePath).GameType);
+            Assert.Equal((int)GameTypeEnum.SA, Editor.Read(three).GameType);
         }
 
         [Fact]

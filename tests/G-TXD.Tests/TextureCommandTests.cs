@@ -1,16 +1,13 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using Microsoft.DirectX.Direct3D;
 using TXD;
 using Xunit;
-using Timer = System.Windows.Forms.Timer;
 
 namespace G_TXD.Tests
 {
@@ -19,36 +16,18 @@ namespace G_TXD.Tests
     /// its windows answered as a user answers them, and its result read back from the file written.
     /// </summary>
     [Collection("editor")]
-    public class TextureCommandTests : IDisposable
+    public class TextureCommandTests : EditorTest
     {
-        private readonly string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
-        private readonly Replies replies = new Replies();
-        private frmMain main;
-
-        public TextureCommandTests()
+        public override void Dispose()
         {
-            Editor.FreshSettings();
-            Directory.CreateDirectory(dir);
-        }
-
-        public void Dispose()
-        {
-            if (main != null && !main.IsDisposed)
-                main.Close();
-            replies.Dispose();
-            Directory.Delete(dir, true);
             foreach (string template in Directory.GetFiles(Path.Combine(Editor.Home, "templates")))
                 File.Delete(template);
+            base.Dispose();
         }
 
         private Archive Shown
         {
             get { return main.TextureArchives[main.SelectedArchive]; }
-        }
-
-        private string Say(string key)
-        {
-            return main.language.getValue(key);
         }
 
         private void Select(params int[] rows)
@@ -62,11 +41,6 @@ namespace G_TXD.Tests
         private void Click(string item)
         {
             Editor.Click(main, item);
-        }
-
-        private static T Field<T>(object owner, string name)
-        {
-            return Editor.Get<T>(owner, name);
         }
 
         /// <summary>
@@ -142,7 +116,7 @@ namespace G_TXD.Tests
         /// </summary>
         private void AddWindow(Action<AddTextureWindow, ListView> set, params string[] files)
         {
-            replies.Then((Action<Form>)(f =>
+            replies.Then<AddTextureWindow>(f =>
             {
                 foreach (string file in files)
                     Field<ToolStripMenuItem>(f, "addToolStripMenuItem").PerformClick();
@@ -151,10 +125,10 @@ namespace G_TXD.Tests
                 {
                     Row(rows, -1);
                     Row(rows, 0);
-                    set((AddTextureWindow)f, rows);
+                    set(f, rows);
                 }
                 Field<Button>(f, rows.Items.Count > 0 ? "addButton" : "cancelButton").PerformClick();
-            }));
+            });
             foreach (string file in files)
                 replies.Then(file);
         }
@@ -171,11 +145,11 @@ namespace G_TXD.Tests
         private void FolderAndFormat(string folder, string format)
         {
             main.folderBrowserDialog1.SelectedPath = Directory.CreateDirectory(folder).FullName;
-            replies.Then("").Then((Action<Form>)(f =>
+            replies.Then("").Then<Form>(f =>
             {
                 Field<RadioButton>(f, "rb" + format).Checked = true;
                 Field<Button>(f, "goButton").PerformClick();
-            }));
+            });
         }
 
         [Fact]
@@ -530,75 +504,6 @@ namespace G_TXD.Tests
             }
             Assert.Empty(replies.Said);
             Assert.Equal("one", Shown.Tab.Title);
-        }
-    }
-
-    /// <summary>
-    /// Answers the modal windows the editor opens, from a timer that ticks inside their modal loop,
-    /// each showing with the next reply queued (given once the tick is over, so that a window the
-    /// reply opens is answered in its own loop): a DialogResult closes a message box (whose text is
-    /// kept in Said), a path is typed into a file dialog and accepted ("" accepts a folder dialog as
-    /// it stands), an action does what a user does in any other window. With nothing queued a
-    /// window is cancelled, and so is one still open 10 seconds after its reply.
-    /// </summary>
-    class Replies : IDisposable
-    {
-        private readonly Timer timer = new Timer { Interval = 50 };
-        public readonly Queue<object> Waiting = new Queue<object>();
-        public readonly List<string> Said = new List<string>();
-        private readonly Dictionary<Form, int> answered = new Dictionary<Form, int>();
-
-        public Replies()
-        {
-            timer.Tick += delegate { Answer(); };
-            timer.Start();
-        }
-
-        public Replies Then(object reply)
-        {
-            Waiting.Enqueue(reply);
-            return this;
-        }
-
-        private void Answer()
-        {
-            foreach (Form box in answered.Keys.ToArray().Where(f => ++answered[f] == 200).ToArray())
-                box.DialogResult = DialogResult.Cancel;
-            foreach (Form box in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !answered.ContainsKey(f)).ToArray())
-            {
-                answered[box] = 0;
-                box.VisibleChanged += delegate { answered.Remove(box); };
-                object reply = Waiting.Count > 0 ? Waiting.Dequeue() : DialogResult.Cancel;
-                FieldInfo text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-                if (text != null)
-                    Said.Add((string)text.GetValue(box));
-                box.BeginInvoke((MethodInvoker)delegate { Give(box, reply); });
-            }
-        }
-
-        private static void Give(Form box, object reply)
-        {
-            if (reply is string)
-            {
-                ComboBox name = All(box).OfType<ComboBox>().FirstOrDefault(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown);
-                if (name != null)
-                    name.Text = (string)reply;
-                All(box).OfType<Button>().First(b => b.Text == "Open" || b.Text == "Save" || b.Text == "OK").PerformClick();
-            }
-            else if (reply is DialogResult)
-                box.DialogResult = (DialogResult)reply;
-            else
-                ((Action<Form>)reply)(box);
-        }
-
-        private static IEnumerable<Control> All(Control parent)
-        {
-            return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
-        }
-
-        public void Dispose()
-        {
-            timer.Dispose();
         }
     }
 }
