@@ -10,6 +10,11 @@ namespace DFF.Tests
 {
     public class ModelTests
     {
+        static ModelTests()
+        {
+            XDisplay.Hold();
+        }
+
         static float[] Positions(RWGeometry geometry)
         {
             return geometry.VertexInfo.SelectMany(v => new[] { v.X, v.Y, v.Z }).ToArray();

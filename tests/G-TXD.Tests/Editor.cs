@@ -153,6 +153,11 @@ namespace G_TXD.Tests
     /// </summary>
     public abstract class EditorTest : IDisposable
     {
+        static EditorTest()
+        {
+            XDisplay.Hold();
+        }
+
         protected readonly string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
         protected readonly Replies replies = new Replies();
         protected frmMain main;

@@ -11,6 +11,8 @@ public class ArchiveTests : IDisposable
 {
     readonly string dir = Path.Combine(Path.GetTempPath(), "IMG-Tests-" + Guid.NewGuid().ToString("N"));
 
+    static ArchiveTests() { XDisplay.Hold(); }
+
     public ArchiveTests() { Directory.CreateDirectory(dir); }
 
     public void Dispose() { Directory.Delete(dir, true); }

@@ -10,6 +10,10 @@ Public Class Form1Tests
     Private dlg As Form
     Private since As Stopwatch
 
+    Shared Sub New()
+        XDisplay.Hold()
+    End Sub
+
     Public Sub New()
         IO.Directory.CreateDirectory(dir)
         AddHandler ticker.Tick, AddressOf Tick

@@ -8,6 +8,10 @@ Public Class Form1Tests
     Private ReadOnly f As New Form1()
     Private ReadOnly boxes As New ModalBoxes(f)
 
+    Shared Sub New()
+        XDisplay.Hold()
+    End Sub
+
     Public Sub New()
         ' The program reads its map and writes its screen images beside the exe (appPats); here
         ' that is a temporary folder holding the shipped map.
