@@ -203,15 +203,21 @@ namespace TXD
 				// is kept with its alpha byte from here on.
 				if(texture.UsingAlpha && texture.TextureFormat == Format.X8R8G8B8)
 				{
-					Texture image = new Texture(device, texture.Width, texture.Height, texture.MipMaps, Usage.None, Format.A8R8G8B8, Pool.Managed);
-					for(int level = 0; level < texture.MipMaps; level++)
-					{
-						SurfaceLoader.FromSurface(image.GetSurfaceLevel(level), texture.TextureImage.GetSurfaceLevel(level), Filter.None, 0);
-					}
-					texture.TextureImage = image;
-					texture.TextureFormat = Format.A8R8G8B8;
+					convertImage(texture, Format.A8R8G8B8);
 				}
 				setRasterFormat(texture);
+			}
+
+			/// <summary>Every level of the texture's image is converted into the format.</summary>
+			private void convertImage(TXDTexture texture, Format format)
+			{
+				Texture image = new Texture(device, texture.Width, texture.Height, texture.MipMaps, Usage.None, format, Pool.Managed);
+				for(int level = 0; level < texture.MipMaps; level++)
+				{
+					SurfaceLoader.FromSurface(image.GetSurfaceLevel(level), texture.TextureImage.GetSurfaceLevel(level), Filter.None, 0);
+				}
+				texture.TextureImage = image;
+				texture.TextureFormat = format;
 			}
 
 			private static void setRasterFormat(TXDTexture texture)
@@ -251,19 +257,12 @@ namespace TXD
 					{
 						continue;
 					}
-					Format format = texture.UsingAlpha ? Format.Dxt3 : Format.Dxt1;
-					Texture image = new Texture(device, texture.Width, texture.Height, texture.MipMaps, Usage.None, format, Pool.Managed);
-					for(int level = 0; level < texture.MipMaps; level++)
-					{
-						SurfaceLoader.FromSurface(image.GetSurfaceLevel(level), texture.TextureImage.GetSurfaceLevel(level), Filter.None, 0);
-					}
-					texture.TextureImage = image;
-					texture.TextureFormat = format;
+					convertImage(texture, texture.UsingAlpha ? Format.Dxt3 : Format.Dxt1);
 					texture.BytesPerPixel = 16;
 					texture.Palette = null;
 					setAlphaUsed(texture);
 					setRasterFormat(texture);
-					texture.MipMapSizes = levelSizes(image, texture.MipMaps);
+					texture.MipMapSizes = levelSizes(texture.TextureImage, texture.MipMaps);
 				}
 			}
 
