@@ -156,6 +156,8 @@ namespace G_TXD.Tests
         static EditorTest()
         {
             XDisplay.Hold();
+            // Mono's file dialog starts in the Desktop folder and refuses a typed path while it is missing.
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop));
         }
 
         protected readonly string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
