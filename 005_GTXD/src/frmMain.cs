@@ -434,7 +434,7 @@ namespace G_TXD {
 			}
 
 			//execute the rest as normal
-			if(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].MipMaps == 0 || mipMapSlider.Value > txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].MipMaps) {
+			if(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].MipMaps == 0 || mipMapSlider.Value >= txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].MipMaps) {
 				mipMapSlider.Maximum = 1;
 				mipMapSlider.Value = 0;
 				return;

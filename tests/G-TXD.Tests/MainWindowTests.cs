@@ -194,6 +194,24 @@ namespace G_TXD.Tests
         }
 
         [Fact]
+        public void AOneLevelTextureViewedAfterAMipLevelIsShownAtItsOwnLevel()
+        {
+            string file = Editor.MakeArchive(dir, "one.txd", "road");
+            TXDArchive archive = Editor.Read(file);
+            Assert.True(archive.addTextures(new[] { new AddingTexture("flat", Path.Combine(dir, "road.png"), "", "", 0, false) }), archive.DebugMessages);
+            Assert.True(archive.saveFile());
+            archive.Dispose();
+            main = Editor.Start(file);
+            Select(0);
+            TrackBar slider = Control<TrackBar>("mipMapSlider");
+            slider.Value = 1;
+            Editor.Raise(slider, "OnScroll", EventArgs.Empty);
+            Select(1);
+            Editor.Get<SimpleRenderer>(main, "renderer").render();
+            Assert.Equal(0, slider.Value);
+        }
+
+        [Fact]
         public void EditedPropertiesAreSavedAndReadBack()
         {
             string file = Editor.MakeArchive(dir, "one.txd", "road", "wall:a");
