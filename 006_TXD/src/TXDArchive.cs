@@ -524,6 +524,7 @@ namespace TXD
 				if(platform != texture.PlatformID)
 				{
 					texture.PlatformID = platform;
+					texture.DXTCNumber = 0;
 					setAlphaUsed(texture);
 					setCompression(texture);
 				}
@@ -750,10 +751,10 @@ namespace TXD
 				return commonTools.getNullTerminatedString(commonTools.getStringFromBytes(name));
 			}
 
-			/// <summary>A name as its 32-byte field: at most 31 characters and NULs after them.</summary>
+			/// <summary>A name as its 32-byte field: at most 32 characters and NULs after them.</summary>
 			private byte[] nameBytes(string name)
 			{
-				char[] chars = commonTools.getCharArray(commonTools.getNullPaddedString(name.Length > 31 ? name.Substring(0, 31) : name, 32));
+				char[] chars = commonTools.getCharArray(commonTools.getNullPaddedString(name, 32));
 				byte[] bytes = new byte[32];
 				for(int i = 0; i < 32; i++)
 				{

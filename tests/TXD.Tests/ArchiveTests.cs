@@ -202,6 +202,29 @@ namespace TXD.Tests
 		}
 
 		[Fact]
+		public void KeepsANameOfTheFullField()
+		{
+			TXDArchive archive = Load(WriteArchive(VC));
+			archive.Textures[0].TextureName = "abcdefghijklmnopqrstuvwxyz012345";
+			archive.Textures[0].AlphaName = "ABCDEFGHIJKLMNOPQRSTUVWXYZ012345";
+			Assert.True(archive.saveFile());
+			TXDTexture t = Load(archive.ArchiveFile).Textures[0];
+			Assert.Equal(new[] { "abcdefghijklmnopqrstuvwxyz012345", "ABCDEFGHIJKLMNOPQRSTUVWXYZ012345" }, new[] { t.TextureName, t.AlphaName });
+		}
+
+		[Fact]
+		public void ConvertingDxt3WithAlphaIntoSaWritesItsFlags()
+		{
+			TXDArchive archive = new TXDArchive(PathOf("gta3.txd"), 0, GTA3);
+			Assert.True(archive.addTextures(new[] { new AddingTexture("tree", WritePngs(), "tree_a", PathOf("wall_a.png"), 3, true) }), archive.DebugMessages);
+			Assert.True(archive.saveFile());
+			TXDArchive converted = Load(archive.ArchiveFile);
+			converted.GameType = SA;
+			Assert.True(converted.saveFile());
+			Assert.Equal(9, Load(archive.ArchiveFile).Textures[0].DXTCNumber);
+		}
+
+		[Fact]
 		public void ExtractsToBmpAndPng()
 		{
 			TXDArchive archive = Load(WriteArchive(VC));
