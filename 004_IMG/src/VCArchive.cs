@@ -267,15 +267,8 @@ namespace IMG
                 bw.Write(data);
 
                 this.archiveFiles[index] = archive.Files[i];
-                if(!archive.IsSanIMG)
-                {
-                    this.archiveFiles[index].Offset += offset;
-                }
-                else
-                {
-                    this.archiveFiles[index].Offset = offset;
-                    offset += this.archiveFiles[index].Size;
-                }
+                this.archiveFiles[index].Offset = offset;
+                offset += this.archiveFiles[index].Size;
                 index++;
             }
 

@@ -196,12 +196,13 @@ public class ArchiveTests : IDisposable
         Assert.Equal(Padded(second), Extract(archive, 1));
     }
 
-    [Theory, InlineData(0, 0), InlineData(0, 2), InlineData(2, 0)]
-    public void MergeAppendsTheOtherArchive(int kind, int otherKind)
+    // A gap before the other archive's files: they are appended packed, so the merged offsets are not the other's.
+    [Theory, InlineData(0, 0, 0), InlineData(0, 2, 0), InlineData(2, 0, 0), InlineData(0, 0, 2)]
+    public void MergeAppendsTheOtherArchive(int kind, int otherKind, int gap)
     {
         byte[] x = Chunk(3000, 2), y = Chunk(10, 3);
         string img = Make(kind, "a", First(kind), Chunk(10, 1));
-        IMGArchive other = Open(otherKind, Make(otherKind, "b", First(otherKind), x, y));
+        IMGArchive other = Open(otherKind, Make(otherKind, "b", First(otherKind) + gap, x, y));
         Open(kind, img).mergeArchive(other);
         IMGArchive archive = Open(kind, img);
         Assert.Equal(new[] { "a0.txd", "b0.txd", "b1.txd" }, Names(archive));
