@@ -41,9 +41,15 @@ namespace DFF
 
         public bool loadFile()
         {
-            br = new BinaryReader(File.Open(file, FileMode.Open));
-            readHeader();
-            br.Close();
+            br = new BinaryReader(File.OpenRead(file));
+            try
+            {
+                readHeader();
+            }
+            finally
+            {
+                br.Close();
+            }
             return true;
         }
 
@@ -489,7 +495,10 @@ namespace DFF
             Header = null;
             PreviousHeader = null;
             commonTools = null;
-            clump.Dispose();
+            if (clump != null)
+            {
+                clump.Dispose();
+            }
         }
 
         public RWClump Clump
