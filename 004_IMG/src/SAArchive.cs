@@ -671,6 +671,12 @@ namespace IMG
             string nameCopy = originalString;
             string[] tokens = nameCopy.Split(new char[] {'.'});
             
+            //No extension, or one that leaves no room for the name: keep the first 24 characters
+            if(tokens.Length == 1 || tokens[tokens.Length -1].Length > 22)
+            {
+                return originalString.Substring(0,24);
+            }
+
             string truncatedPath = originalString.Substring(0,(23-tokens[tokens.Length -1].Length));
             truncatedPath = truncatedPath + "." + tokens[tokens.Length-1];
 

@@ -115,9 +115,9 @@ public class ArchiveTests : IDisposable
     {
         string img = Make(kind, "a", First(kind), Chunk(10, 1));
         byte[] model = Chunk(5000, 2), other = Chunk(20, 3);
-        Open(kind, img).addFile(new[] { Save("new.dff", model), Save("a_rather_long_model_name_here.dff", other) });
+        Open(kind, img).addFile(new[] { Save("new.dff", model), Save("a_rather_long_model_name_here.dff", other), Save("a_long_name_without_extension", other) });
         IMGArchive archive = Open(kind, img);
-        Assert.Equal(new[] { "a0.txd", "new.dff", "a_rather_long_model_.dff" }, Names(archive));
+        Assert.Equal(new[] { "a0.txd", "new.dff", "a_rather_long_model_.dff", "a_long_name_without_exte" }, Names(archive));
         Assert.Equal(Padded(model), Extract(archive, 1));
         Assert.Equal(Padded(other), Extract(archive, 2));
     }
