@@ -533,7 +533,7 @@ namespace IMG
                 bw.Write(data);
 
                 
-                this.archiveFiles[index] = archive.Files[i];
+                this.archiveFiles[index] = new DIRItem(archive.Files[i].Offset, archive.Files[i].Size, archive.Files[i].Name);
                 this.archiveFiles[index].Offset = (offHolder/2048);
 
                 offHolder += (this.archiveFiles[index].Size * 2048);

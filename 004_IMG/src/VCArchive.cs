@@ -266,7 +266,7 @@ namespace IMG
 
                 bw.Write(data);
 
-                this.archiveFiles[index] = archive.Files[i];
+                this.archiveFiles[index] = new DIRItem(archive.Files[i].Offset, archive.Files[i].Size, archive.Files[i].Name);
                 this.archiveFiles[index].Offset = offset;
                 offset += this.archiveFiles[index].Size;
                 index++;
