@@ -245,7 +245,7 @@ namespace IMG
         public bool mergeArchive(IMGArchive archive)
         {
             BinaryReader br = new BinaryReader(File.Open(archive.IMGFile, FileMode.Open ,FileAccess.Read));
-            BinaryWriter bw = new BinaryWriter(File.Open(this.imgFile, FileMode.Append ,FileAccess.Write));
+            BinaryWriter bw = new BinaryWriter(File.Open(this.imgFile, FileMode.Open ,FileAccess.Write));
 
             int index = this.archiveFiles.Length;
             this.getGreatestOffset();
@@ -256,6 +256,7 @@ namespace IMG
             {
                 offset = this.archiveFiles[this.greatestOffset].Offset + this.archiveFiles[this.greatestOffset].Size;
             }
+            bw.BaseStream.Position = offset * 2048;
 
             for(int i = 0;i<archive.Files.Length;i++) 
             {
