@@ -292,7 +292,7 @@ namespace IMG
 
             if(IMGFile.EndsWith(".img"))
             {
-                IMGFile = IMGFile.Replace(".img",".dir");
+                IMGFile = IMGFile.Substring(0,IMGFile.Length - 4) + ".dir";
                 if(this.commonTools.doesFileExsist(IMGFile))
                 {
                     return IMGFile;
