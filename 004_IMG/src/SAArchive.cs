@@ -37,6 +37,7 @@ namespace IMG
             {
                 this.debugMessages = "Not a version 2.0 img archive";
                 this.imgFile = null;
+                br.Close();
                 return;
             }
 
