@@ -110,7 +110,7 @@ namespace IMG
         {
             BinaryWriter bw = new BinaryWriter(File.Create(output));
 
-            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open));
+            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open, FileAccess.Read));
 
 
             br.BaseStream.Position = this.archiveFiles[index].Offset * 2048;
@@ -136,7 +136,7 @@ namespace IMG
         {
             BinaryWriter bw = new BinaryWriter(File.Create(output));
 
-            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open));
+            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open, FileAccess.Read));
 
 
             br.BaseStream.Position = this.archiveFiles[index].Offset * 2048;

@@ -314,7 +314,7 @@ namespace IMG
         {
             BinaryWriter bw = new BinaryWriter(File.Create(output));
 
-            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open));
+            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open, FileAccess.Read));
 
 
             br.BaseStream.Position = this.archiveFiles[index].Offset * 2048;
@@ -340,7 +340,7 @@ namespace IMG
         {
             BinaryWriter bw = new BinaryWriter(File.Create(output));
 
-            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open));
+            BinaryReader br = new BinaryReader(File.Open(this.imgFile, FileMode.Open, FileAccess.Read));
 
 
             br.BaseStream.Position = this.archiveFiles[index].Offset * 2048;
