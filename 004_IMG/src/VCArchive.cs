@@ -142,7 +142,17 @@ namespace IMG
             {
                 fi = new FileInfo(files[i]);
                 
-                br = new BinaryReader(File.Open(files[i],FileMode.Open));
+                try
+                {
+                    br = new BinaryReader(File.Open(files[i],FileMode.Open,FileAccess.Read));
+                }
+                catch
+                {
+                    //Keep what is done so far: close the archive and save its directory
+                    bw.Close();
+                    this.saveDIR();
+                    throw;
+                }
                 
                 if(fi.Length > (this.archiveFiles[indexes[i]].Size*2048))
                 {
@@ -384,7 +394,18 @@ namespace IMG
             for(int i =0;i<files.Length;i++)
             {
                 
-                br = new BinaryReader(File.Open(files[i],FileMode.Open));
+                try
+                {
+                    br = new BinaryReader(File.Open(files[i],FileMode.Open,FileAccess.Read));
+                }
+                catch
+                {
+                    //Keep what is done so far: close the archive and save its directory
+                    bw.Close();
+                    Array.Resize(ref this.archiveFiles, num + i);
+                    this.saveDIR();
+                    throw;
+                }
                 
                 size = 0;
                 bw.BaseStream.Position = offset;
