@@ -302,7 +302,7 @@ namespace IMG
             pb.Value = 0;
 
             BinaryReader br = new BinaryReader(File.Open(this.imgFile,FileMode.Open));
-            BinaryWriter bw = new BinaryWriter(File.Create("temp.img"));
+            BinaryWriter bw = new BinaryWriter(File.Create(this.imgFile + ".tmp"));
 
 
             long nextOffset = 0;
@@ -352,7 +352,7 @@ namespace IMG
             bw.Close();
             br.Close();
             File.Delete(this.imgFile);
-            File.Move("temp.img",this.imgFile);
+            File.Move(this.imgFile + ".tmp",this.imgFile);
             loadDIR();
 
             return true;

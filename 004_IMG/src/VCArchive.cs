@@ -91,8 +91,8 @@ namespace IMG
         {
           
             BinaryReader br = new BinaryReader(File.Open(this.imgFile,FileMode.Open));
-            BinaryWriter bw1 = new BinaryWriter(File.Create("temp.dir"));
-            BinaryWriter bw = new BinaryWriter(File.Create("temp.img"));
+            BinaryWriter bw1 = new BinaryWriter(File.Create(this.dirFile + ".tmp"));
+            BinaryWriter bw = new BinaryWriter(File.Create(this.imgFile + ".tmp"));
 
             long fileSize = 0;
 
@@ -118,8 +118,8 @@ namespace IMG
 
             File.Delete(this.imgFile);
             File.Delete(this.dirFile);
-            File.Move("temp.img",this.imgFile);
-            File.Move("temp.dir",this.dirFile);
+            File.Move(this.imgFile + ".tmp",this.imgFile);
+            File.Move(this.dirFile + ".tmp",this.dirFile);
             loadDIR();
             this.getGreatestOffset();
             return true;

@@ -177,19 +177,16 @@ public class ArchiveTests : IDisposable
     }
 
     [Theory, InlineData(0), InlineData(2)]
-    public void RebuildPacksTheFilesThroughTempFilesInTheWorkingFolder(int kind)
+    public void RebuildPacksTheFilesThroughTempFilesBesideTheArchive(int kind)
     {
         byte[] first = Chunk(3000, 1), second = Chunk(10, 2);
         string img = Make(kind, "a", First(kind) + 3, first, second);
         IMGArchive archive = Open(kind, img);
         ToolStripProgressBar bar = new ToolStripProgressBar();
-        string cwd = Environment.CurrentDirectory;
-        Environment.CurrentDirectory = dir;
-        try { archive.rebuild(bar); }
-        finally { Environment.CurrentDirectory = cwd; }
+        archive.rebuild(bar);
         Assert.True(bar.Value > 0);
         Assert.Equal((First(kind) + 3) * 2048, new FileInfo(img).Length);
-        Assert.False(File.Exists(Path.Combine(dir, "temp.img")));
+        Assert.False(File.Exists(img + ".tmp"));
         archive = Open(kind, img);
         Assert.Equal(new long[] { First(kind), First(kind) + 2 }, Offsets(archive));
         Assert.Equal(Padded(first), Extract(archive, 0));
