@@ -469,6 +469,9 @@ namespace G_TXD
         }
 
         private void removeToolStripMenuItem_Click(object sender, EventArgs e) {
+            if (texturesListView.Items.Count == 0)
+                return;
+
             // Removes only the entry at selectedIndex, even when several rows are selected.
             textures = killArrayItem(textures, selectedIndex);
             updateDisplay();

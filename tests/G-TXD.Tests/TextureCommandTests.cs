@@ -181,6 +181,21 @@ namespace G_TXD.Tests
         }
 
         [Fact]
+        public void RemoveInTheAddWindowEmptiesTheListAndThenDoesNothing()
+        {
+            main = Editor.Start(Editor.MakeArchive(dir, "one.txd", "wall"));
+            AddWindow((window, rows) =>
+            {
+                Field<ToolStripMenuItem>(window, "removeToolStripMenuItem").PerformClick();
+                Assert.Empty(rows.Items);
+                Field<ToolStripMenuItem>(window, "removeToolStripMenuItem").PerformClick();
+            }, Image("moss.png", 16, 16, Color.Cyan));
+            Click("addToolStripMenuItem");
+            Assert.Equal(new[] { "wall" }, Shown.TextureArchive.Textures.Select(t => t.TextureName));
+            Assert.Equal(Say("0169"), Editor.Status(main));
+        }
+
+        [Fact]
         public void ImagesDroppedFromAFolderWithCapitalsAreAddedThroughTheAddWindow()
         {
             main = Editor.Start(Editor.MakeArchive(dir, "one.txd", "wall"));
