@@ -375,6 +375,7 @@ namespace G_TXD
                 // Codes are 0 for 32 bit, 1 for DXT1 and 3 for DXT3; the list columns and
                 // updateProperties use the same mapping.
                 textures[texturesListView.SelectedItems[i].Index].Compression = compression;
+                texturesListView.SelectedItems[i].SubItems[3].Text = compression == 0 ? "Uncompressed" : "DXT" + compression;
             }      
 
             texturesListView.Focus();
@@ -447,7 +448,7 @@ namespace G_TXD
             openFilePreview.OpenDialog.FileName = "";
             openFilePreview.OpenDialog.Multiselect = true;
             openFilePreview.OpenDialog.Filter = parentForm.language.getValue("0168") +
-                "|*.bmp;*.jpg;*.png;*.tga;*.dds|Bitmap|*.bmp|JPEG Image|*.jpg|TGA Image|.*tga|PNG Image|*.png|Direct X Texture|*.dds";
+                "|*.bmp;*.jpg;*.png;*.tga;*.dds|Bitmap|*.bmp|JPEG Image|*.jpg|TGA Image|*.tga|PNG Image|*.png|Direct X Texture|*.dds";
             if (inTemplates == false)
                 openFilePreview.OpenDialog.InitialDirectory = parentForm.settings.getValue("lastAddPath");
             else
@@ -485,7 +486,7 @@ namespace G_TXD
             parentForm.openFileDialog1.Multiselect = false;
             parentForm.openFileDialog1.FileName = "";
             parentForm.openFileDialog1.Filter = parentForm.language.getValue("0168") +
-                "|*.bmp;*.jpg;*.png;*.tga;*.dds|Bitmap|*.bmp|JPEG Image|*.jpg|TGA Image|.*tga|PNG Image|*.png|Direct X Texture|*.dds";
+                "|*.bmp;*.jpg;*.png;*.tga;*.dds|Bitmap|*.bmp|JPEG Image|*.jpg|TGA Image|*.tga|PNG Image|*.png|Direct X Texture|*.dds";
             DialogResult result = parentForm.openFileDialog1.ShowDialog();
 
             if (result != DialogResult.Cancel) {
@@ -503,7 +504,7 @@ namespace G_TXD
             parentForm.openFileDialog1.Multiselect = false;
             parentForm.openFileDialog1.FileName = "";
             parentForm.openFileDialog1.Filter = parentForm.language.getValue("0168") + 
-                "|*.bmp;*.jpg;*.png;*.tga;*.dds|Bitmap|*.bmp|JPEG Image|*.jpg|TGA Image|.*tga|PNG Image|*.png|Direct X Texture|*.dds";
+                "|*.bmp;*.jpg;*.png;*.tga;*.dds|Bitmap|*.bmp|JPEG Image|*.jpg|TGA Image|*.tga|PNG Image|*.png|Direct X Texture|*.dds";
             DialogResult result = parentForm.openFileDialog1.ShowDialog();
 
             if (result != DialogResult.Cancel) {
@@ -513,6 +514,7 @@ namespace G_TXD
                 // user typed is kept.
                 if (textures[selectedIndex].AlphaName.Trim() == "")
                     textures[selectedIndex].AlphaName = commonTools.getFileNameFromPath(parentForm.openFileDialog1.FileName);
+                texturesListView.Items[selectedIndex].SubItems[1].Text = textures[selectedIndex].AlphaName;
 
                 updateProperties();
             }
@@ -695,6 +697,7 @@ namespace G_TXD
             // edits a single row.
             if (selectedIndex < textures.Length && (textures != null && textures[selectedIndex] != null)) {
                 textures[selectedIndex].TextureName = textureNameTB.Text;
+                texturesListView.Items[selectedIndex].Text = textureNameTB.Text;
             }
         }
 
@@ -704,6 +707,7 @@ namespace G_TXD
 
             if (selectedIndex < textures.Length && (textures != null && textures[selectedIndex] != null)) {
                 textures[selectedIndex].AlphaName = alphaNameTextBox.Text;
+                texturesListView.Items[selectedIndex].SubItems[1].Text = alphaNameTextBox.Text;
             }
         }
 
