@@ -53,6 +53,16 @@ namespace G_TXD
             this.Close();
         }
 
+        /// <summary>
+        /// A close by the title bar's close button, with neither button chosen, cancels: nothing
+        /// is saved.
+        /// </summary>
+        private void SaveWindow_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            if (this.DialogResult != DialogResult.OK && !this.saveNone)
+                this.cancel = this.saveNone = true;
+        }
+
         public bool Cancel
         {
             get { return this.cancel; }
@@ -69,8 +79,8 @@ namespace G_TXD
         }
 
         /// <summary>
-        /// Set only by the Save None button here. The public setter lets a reused instance be reset
-        /// to false.
+        /// Set by the Save None button here, and with Cancel when the window is closed without a
+        /// choice. The public setter lets a reused instance be reset to false.
         /// </summary>
         public bool SaveNone
         {
@@ -169,6 +179,7 @@ namespace G_TXD
             this.allButton.Size = new System.Drawing.Size(109, 29);
             this.allButton.TabIndex = 3;
             this.allButton.Text = "Save All";
+            this.allButton.DialogResult = System.Windows.Forms.DialogResult.OK;
             this.allButton.UseVisualStyleBackColor = true;
             this.allButton.Click += new System.EventHandler(this.allButton_Click);
             // SaveWindow
@@ -184,6 +195,7 @@ namespace G_TXD
             this.ShowInTaskbar = false;
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.Text = " G-TXD - Save Changes";
+            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.SaveWindow_FormClosing);
             this.contextMenuStrip1.ResumeLayout(false);
             this.ResumeLayout(false);
             this.PerformLayout();

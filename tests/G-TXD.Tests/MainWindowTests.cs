@@ -280,6 +280,23 @@ namespace G_TXD.Tests
         }
 
         [Fact]
+        public void ClosingTheSaveWindowWithoutAChoiceSavesNothing()
+        {
+            string one = Editor.MakeArchive(dir, "one.txd", "road");
+            string two = Editor.MakeArchive(dir, "two.txd", "sky");
+            main = Editor.Start(one, two);
+            Editor.Click(main, "gTA3ToolStripMenuItem");
+            main.SelectedArchive = 0;
+            Editor.Click(main, "gTA3ToolStripMenuItem");
+            replies.Then<SaveWindow>(w => w.Close());
+            Editor.Click(main, "closeAllToolStripMenuItem");
+            Assert.Empty(replies.Waiting);
+            Assert.Empty(Open);
+            Assert.Equal((int)GameTypeEnum.SA, Editor.Read(one).GameType);
+            Assert.Equal((int)GameTypeEnum.SA, Editor.Read(two).GameType);
+        }
+
+        [Fact]
         public void GameVersionSetFromTheMenuAndTheStatusBarIsSaved()
         {
             string one = Editor.MakeArchive(dir, "one.txd", "road");
