@@ -263,8 +263,8 @@ namespace G_TXD
 				}
 					// Otherwise an unsupported file type was added.
 			}
-			// Open the dialog if a valid file type was found and it all goes ok.
-			if(textureFound)
+			// Open the dialog if a valid file type was found and an archive is open to add to.
+			if(textureFound && ArchivesOpen())
 			{
 				AddTextureWindow addDialog = new AddTextureWindow(this, files);
 				addDialog.ShowDialog();

@@ -507,6 +507,9 @@ namespace G_TXD.Tests
                 Click(command);
                 Assert.Equal(Say("0072"), Editor.Status(main));
             }
+            Field<ToolStripStatusLabel>(main, "SBMain").Text = "";
+            Editor.Raise(Field<Control>(main, "archivesTabControl"), "OnDragDrop", new DragEventArgs(new DataObject(DataFormats.FileDrop, new[] { Image("leaf.png", 16, 16, Color.Yellow) }), 0, 0, 0, DragDropEffects.All, DragDropEffects.All));
+            Assert.Equal(Say("0072"), Editor.Status(main));
             main.Close();
             string file = Editor.MakeArchive(dir, "one.txd", "road", "wall:a");
             main = Editor.Start(file);
