@@ -669,10 +669,12 @@ namespace G_TXD
 
 		private void deleteRecentFilesToolStripMenuItem_Click(object sender, System.EventArgs e)
 		{
+			// "none" marks an empty recent slot (see openRecent).
 			for(int i = 1 ; i < 11 ; i++)
 			{
-				File.Delete(settings.getValue("recent" + i));
+				settings.setValue("recent" + i, "none");
 			}
+			populateRecentFileListing();
 		}
 
 		private void gatherDataToolStripMenuItem_Click(object sender, System.EventArgs e)

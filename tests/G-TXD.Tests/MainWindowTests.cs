@@ -320,7 +320,7 @@ namespace G_TXD.Tests
         }
 
         [Fact]
-        public void TheDebugMenuShowsWhenTheSettingsAskAndDeletesTheRecentFiles()
+        public void TheDebugMenuShowsWhenTheSettingsAskAndClearsTheRecentList()
         {
             string one = Editor.MakeArchive(dir, "one.txd", "road");
             main = Editor.Start(one);
@@ -328,7 +328,9 @@ namespace G_TXD.Tests
             Restart();
             Assert.True(Item("debugToolStripMenuItem").Visible);
             Editor.Click(main, "deleteRecentFilesToolStripMenuItem");
-            Assert.False(File.Exists(one));
+            Assert.True(File.Exists(one));
+            Assert.Equal("none", Item("recent1ToolStripMenuItem").Text);
+            Assert.Equal("none", main.settings.getValue("recent1"));
         }
     }
 }
