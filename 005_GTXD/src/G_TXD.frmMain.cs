@@ -693,59 +693,70 @@ namespace G_TXD
 			dxt3[0] = "--Start";
 			unc[0] = "--Start";
 			string post = "";
-			foreach(FileInfo file in di.GetFiles("*.txd"))
+			try
 			{
-				SBMain.Text = file.FullName;
-				SB.Refresh();
-				txd = new TXDArchive(file.FullName);
-				txd.loadFile(this.renderer.Device, 0);
-				if(txd.Textures != null)
+				foreach(FileInfo file in di.GetFiles("*.txd"))
 				{
-					if(txd.Textures.Length != 0)
+					SBMain.Text = file.FullName;
+					SB.Refresh();
+					txd = new TXDArchive(file.FullName);
+					txd.loadFile(this.renderer.Device, 0);
+					if(txd.Textures != null)
 					{
-						for(i = 0 ; i < txd.Textures.Length ; i++)
+						if(txd.Textures.Length != 0)
 						{
-							// A texture is logged only the first time its AlphaUsed, RasterFormat
-							// and FilterFlags combination appears in its group. files.txt names
-							// the first file holding each combination.
-							post = txd.Textures[i].AlphaUsed.ToString() + ", " + txd.Textures[i].RasterFormat.ToString() + ", " + txd.Textures[i].FilterFlags.ToString();
-							// DXTC numbers 8 and 1 are grouped together, as are 9 and 3. Every
-							// other value goes to the uncompressed list.
-							if(txd.Textures[i].DXTCNumber == 8 || txd.Textures[i].DXTCNumber == 1)
+							for(i = 0 ; i < txd.Textures.Length ; i++)
 							{
-								if(!onArray(dxt1, post))
+								// A texture is logged only the first time its AlphaUsed, RasterFormat
+								// and FilterFlags combination appears in its group. files.txt names
+								// the first file holding each combination.
+								post = txd.Textures[i].AlphaUsed.ToString() + ", " + txd.Textures[i].RasterFormat.ToString() + ", " + txd.Textures[i].FilterFlags.ToString();
+								// DXTC numbers 8 and 1 are grouped together, as are 9 and 3. Every
+								// other value goes to the uncompressed list.
+								if(txd.Textures[i].DXTCNumber == 8 || txd.Textures[i].DXTCNumber == 1)
 								{
-									dxt1 = incStas(dxt1);
-									dxt1[dxt1.Length - 1] = post;
-									sw.Write(file.FullName + ", " + post + "\r\n");
+									if(!onArray(dxt1, post))
+									{
+										dxt1 = incStas(dxt1);
+										dxt1[dxt1.Length - 1] = post;
+										sw.Write(file.FullName + ", " + post + "\r\n");
+									}
 								}
-							}
-							else if(txd.Textures[i].DXTCNumber == 9 || txd.Textures[i].DXTCNumber == 3)
-							{
-								if(!onArray(dxt3, post))
+								else if(txd.Textures[i].DXTCNumber == 9 || txd.Textures[i].DXTCNumber == 3)
 								{
-									dxt3 = incStas(dxt3);
-									dxt3[dxt3.Length - 1] = post;
-									sw.Write(file.FullName + ", " + post + "\r\n");
+									if(!onArray(dxt3, post))
+									{
+										dxt3 = incStas(dxt3);
+										dxt3[dxt3.Length - 1] = post;
+										sw.Write(file.FullName + ", " + post + "\r\n");
+									}
 								}
-							}
-							else
-							{
-								if(!onArray(unc, post))
+								else
 								{
-									unc = incStas(unc);
-									unc[unc.Length - 1] = post;
-									sw.Write(file.FullName + ", " + post + "\r\n");
+									if(!onArray(unc, post))
+									{
+										unc = incStas(unc);
+										unc[unc.Length - 1] = post;
+										sw.Write(file.FullName + ", " + post + "\r\n");
+									}
 								}
 							}
 						}
 					}
+					// Each archive is disposed before the next one is loaded, so only one is held at a
+					// time.
+					txd.Dispose();
 				}
-				// Each archive is disposed before the next one is loaded, so only one is held at a
-				// time.
-				txd.Dispose();
 			}
-			sw.Close();
+			catch(DirectoryNotFoundException)
+			{
+				SBMain.Text = language.getValue("0101");
+				return;
+			}
+			finally
+			{
+				sw.Close();
+			}
 			sw = new StreamWriter(Application.StartupPath + "\\dxt1_results.txt");
 			for(i = 0 ; i < dxt1.Length ; i++)
 			{

@@ -320,7 +320,7 @@ namespace G_TXD.Tests
         }
 
         [Fact]
-        public void TheDebugMenuShowsWhenTheSettingsAskAndClearsTheRecentList()
+        public void TheDebugMenuShowsWhenTheSettingsAskClearsTheRecentListAndReportsNoDataFolder()
         {
             string one = Editor.MakeArchive(dir, "one.txd", "road");
             main = Editor.Start(one);
@@ -331,6 +331,10 @@ namespace G_TXD.Tests
             Assert.True(File.Exists(one));
             Assert.Equal("none", Item("recent1ToolStripMenuItem").Text);
             Assert.Equal("none", main.settings.getValue("recent1"));
+
+            Editor.Click(main, "gatherDataToolStripMenuItem");
+            Assert.Equal("A file could not be found", Editor.Status(main));
+            File.Delete(Path.Combine(Editor.Home, "files.txt"));
         }
     }
 }
