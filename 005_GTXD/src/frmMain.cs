@@ -301,12 +301,13 @@ namespace G_TXD {
 		
 		//Form / Form Object Events
 		private void frmMain_Load(object sender, System.EventArgs e) {
-			// Close() followed by Dispose() shuts the form down when Direct3D could not start.
-			// Execution still carries on through the rest of this method afterwards.
+			// Close() followed by Dispose() shuts the form down when Direct3D could not start; the
+			// rest needs what the constructor set up only with a device (the language among it).
 			if(renderer.Device == null) {
 				MessageBox.Show("DirectX Failed to initalize.\r\nUnable to start G-TXD");
 				Close();
 				this.Dispose();
+				return;
 			}
 			// Settings values are compared as strings, so only the exact text "true" resumes the
 			// previous session.
@@ -353,7 +354,10 @@ namespace G_TXD {
 			settings.setValue("splitterDistance", splitContainer1.SplitterDistance.ToString());
 			
 			settings.saveFile();
-			SBMain.Text = language.getValue("0067");
+			// No language is set when Direct3D failed at startup and Load closes the window.
+			if(language != null) {
+				SBMain.Text = language.getValue("0067");
+			}
 			deleteTemps();
 			
 			// The renderer is disposed before the textures that were created on its device. Sprite

@@ -67,6 +67,32 @@ namespace G_TXD.Tests
         }
 
         [Fact]
+        public void AFailedDirect3DStartIsReportedAndTheWindowCloses()
+        {
+            // The stand-in device never refuses, so the window is built as it is when Direct3D
+            // refused one: no device, so the constructor set no language.
+            main = new frmMain(new string[0]);
+            SimpleRenderer renderer = Editor.Get<SimpleRenderer>(main, "renderer");
+            renderer.Dispose();
+            main.language = null;
+            Exception thrown = null;
+            System.Threading.ThreadExceptionEventHandler caught = (s, e) => thrown = thrown ?? e.Exception;
+            Application.ThreadException += caught;
+            try
+            {
+                main.Show();
+                Application.DoEvents();
+            }
+            finally
+            {
+                Application.ThreadException -= caught;
+            }
+            Assert.Null(thrown);
+            Assert.Equal("DirectX Failed to initalize.\r\nUnable to start G-TXD", replies.Said.Single());
+            Assert.True(main.IsDisposed);
+        }
+
+        [Fact]
         public void OptionsChosenAreKeptAcrossARestart()
         {
             main = Editor.Start();
