@@ -400,7 +400,7 @@ namespace G_TXD {
 			// paired for each frame.
 			sprite.Begin(SpriteFlags.AlphaBlend);
 			//exit if there is nothing to render.
-			if(archivesTabControl.SelectedIndex == -1 || txdArchives == null || txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures == null || txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures.Length == 0 || selectedTexture > txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures.Length || selectedTexture < 0) {
+			if(archivesTabControl.SelectedIndex == -1 || txdArchives == null || txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures == null || txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures.Length == 0 || selectedTexture >= txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures.Length || selectedTexture < 0) {
 				if(splash != null) {
 					sprite.Draw2D(splash, new Point(0, 0), 0, new Point(10, 10), Color.White);
 				}

@@ -238,6 +238,16 @@ namespace G_TXD.Tests
         }
 
         [Fact]
+        public void ASelectedTextureIndexEqualToTheTextureCountIsNotDrawn()
+        {
+            main = Editor.Start(Editor.MakeArchive(dir, "one.txd", "road", "wall"));
+            Select(1);
+            // Textures run 0 to Length - 1: an index of Length is as stale as one past it.
+            typeof(frmMain).GetField("selectedTexture", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).SetValue(main, 2);
+            Assert.Null(Record.Exception(() => Editor.Get<SimpleRenderer>(main, "renderer").render()));
+        }
+
+        [Fact]
         public void EditedPropertiesAreSavedAndReadBack()
         {
             string file = Editor.MakeArchive(dir, "one.txd", "road", "wall:a");
