@@ -433,8 +433,11 @@ namespace G_TXD {
 		}
 
 		private void genMipTexture() {
+			// The field is cleared with the old copy, so that a level this texture lacks leaves
+			// nothing for the caller to draw.
 			if(MipTexture != null) {
 				MipTexture.Dispose();
+				MipTexture = null;
 			}
 
 			//execute the rest as normal

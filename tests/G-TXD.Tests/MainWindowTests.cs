@@ -232,9 +232,13 @@ namespace G_TXD.Tests
             TrackBar slider = Control<TrackBar>("mipMapSlider");
             slider.Value = 1;
             Editor.Raise(slider, "OnScroll", EventArgs.Empty);
+            Editor.Get<SimpleRenderer>(main, "renderer").render();
+            Assert.NotNull(Editor.Get<Texture>(main, "MipTexture"));
             Select(1);
             Editor.Get<SimpleRenderer>(main, "renderer").render();
             Assert.Equal(0, slider.Value);
+            // The copy of road's level is released and not drawn again.
+            Assert.Null(Editor.Get<Texture>(main, "MipTexture"));
         }
 
         [Fact]
