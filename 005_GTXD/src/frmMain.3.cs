@@ -659,10 +659,12 @@ namespace G_TXD
                         if (tempTexture != null)
                         { tempTexture.Dispose(); }
                         tempTexture = TextureLoader.FromFile(renderer.Device, Application.StartupPath + "\\temp\\edit_temp_" + i.ToString() + ".bmp");
-                        // Only level 0 takes the edited pixels. GenerateMipSubLevels then
-                        // refreshes the lower levels from it.
+                        // Only level 0 takes the edited pixels. GenerateMipSubLevels alone does
+                        // nothing to a texture made without automatic mip maps, so FilterTexture
+                        // rebuilds the lower levels from level 0, as the other rebuilds here do.
                         SurfaceLoader.FromSurface(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage.GetSurfaceLevel(0), tempTexture.GetSurfaceLevel(0), Filter.None, 0);
                         txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage.GenerateMipSubLevels();
+                        TextureLoader.FilterTexture(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage, 0, Filter.Linear);
                     }
                 }
                 catch (Win32Exception)
