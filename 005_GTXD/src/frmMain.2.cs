@@ -332,6 +332,7 @@ namespace G_TXD
                 }
                 else
                     SBMain.Text = language.getValue("0053");
+                newWindow.Dispose();
             }
             else
                 SBMain.Text = language.getValue("0053");
@@ -552,13 +553,14 @@ namespace G_TXD
                     txdArchives[archivesTabControl.SelectedIndex].TextureArchive.saveFile();
                 }
             }
-            // The archive is disposed before it leaves the array, because after removal nothing
-            // here holds a reference to it.
-            txdArchives[index].TextureArchive.Dispose();
+            // The closed archive is kept here until the tabs are rebuilt without it, then disposed
+            // with its tab and list view, as closeTheSop does.
+            Archive closed = txdArchives[index];
             txdArchives = this.removeArchiveFromArray(txdArchives, index);
             // Tabs are rebuilt from the array so tab positions keep matching array indexes, which
             // every lookup by SelectedIndex relies on.
             this.populateTabs();
+            closed.Dispose();
             SBMain.Text = language.getValue("0055");
         }
 

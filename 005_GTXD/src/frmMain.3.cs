@@ -499,6 +499,8 @@ namespace G_TXD
                     mergeFrom = new TXDArchive(inFiles[i]);
                     mergeFrom.loadFile(renderer.Device, 0);
                     outputArchive.mergeArchive(mergeFrom);
+                    // The merge made copies of its textures, so each source is released here.
+                    mergeFrom.Dispose();
                 }
 
                 SBProgress.Visible = false;
@@ -508,8 +510,6 @@ namespace G_TXD
                 // from disk.
                 outputArchive.saveFile();
 
-                if (mergeFrom != null)
-                { mergeFrom.Dispose(); }
                 outputArchive.Dispose();
                 openFileCheck(mw.outputFile);
             }
@@ -547,38 +547,39 @@ namespace G_TXD
         /// </summary>
         public string[] getTBFiles(string file)
         {
-            StreamReader sr = new StreamReader(file);
-            string buffer = sr.ReadLine();
             string[] txdNames;
-            if (buffer == "[TXDList]")
+            // The reader is closed on every way out, the missing header and a bad count line too.
+            using (StreamReader sr = new StreamReader(file))
             {
-                buffer = sr.ReadLine();
-                string[] strArr = buffer.Split('=');
-                // Only the text after the first '=' is parsed, so "count=3" gives 3.
-                int count = Convert.ToInt32(strArr[1]);
-
-                txdNames = new string[count];
-                if (count != 0)
+                string buffer = sr.ReadLine();
+                if (buffer == "[TXDList]")
                 {
-                    count = 0;
-                    while (sr.Peek() != -1)
+                    buffer = sr.ReadLine();
+                    string[] strArr = buffer.Split('=');
+                    // Only the text after the first '=' is parsed, so "count=3" gives 3.
+                    int count = Convert.ToInt32(strArr[1]);
+
+                    txdNames = new string[count];
+                    if (count != 0)
                     {
-                        buffer = sr.ReadLine();
-                        if (buffer.StartsWith("path="))
+                        count = 0;
+                        while (sr.Peek() != -1)
                         {
-                            // The 5 characters removed are the length of "path=".
-                            buffer = buffer.Remove(0, 5);
-                                txdNames[count] = buffer;
-                            // Each path line fills the next slot, so the file must hold no more
-                            // path lines than the declared count.
-                            count++;
+                            buffer = sr.ReadLine();
+                            if (buffer.StartsWith("path="))
+                            {
+                                // The 5 characters removed are the length of "path=".
+                                buffer = buffer.Remove(0, 5);
+                                    txdNames[count] = buffer;
+                                // Each path line fills the next slot, so the file must hold no more
+                                // path lines than the declared count.
+                                count++;
+                            }
                         }
                     }
                 }
+                else { return null; }
             }
-            else { return null; }
-            sr.Close();
-            sr.Dispose();
             return txdNames;
         }
 
