@@ -239,10 +239,11 @@ namespace G_TXD
                 else
                 {
                     // A mipmap count of 0 is stored back as 1 so the slider maximum below is never
-                    // negative.
+                    // negative; the highest level shown is then 0, not the -1 worked out above.
                     if (this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].MipMaps == 0)
                     {
                         this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].MipMaps = 1;
+                        this.width = 0;
                     }
                     this.mipMapSlider.Enabled = true;
                     this.mipMapSlider.Maximum = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].MipMaps - 1;
