@@ -446,10 +446,10 @@ namespace G_TXD {
 				mipMapSlider.Value = 0;
 				return;
 			}
-			// The level size is the base size divided by the slider value, not halved per level.
-			// For example, a 256x256 texture gives 128x128 at level 2 and 85x85 at level 3.
-			width = (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Width / mipMapSlider.Value);
-			height = (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Height / mipMapSlider.Value);
+			// The level size is the base size halved once per level, at least 1: a 256x256 texture
+			// gives 64x64 at level 2 and 32x32 at level 3.
+			width = Math.Max(1, txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Width >> mipMapSlider.Value);
+			height = Math.Max(1, txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Height >> mipMapSlider.Value);
 			
 			//create the temporary texture.
 			MipTexture = new Texture(renderer.Device, width, height, 1, 0, Format.A8R8G8B8, Pool.Managed);

@@ -208,7 +208,7 @@ namespace G_TXD.Tests
             Assert.Equal(Color.Black.ToArgb(), alpha[0, 0]);
             Assert.Equal(Color.White.ToArgb(), alpha[0, 15]);
             Editor.Get<SimpleRenderer>(main, "renderer").render();
-            Assert.Equal(8, Editor.Get<Texture>(main, "MipTexture").GetLevelDescription(0).Width);
+            Assert.Equal(4, Editor.Get<Texture>(main, "MipTexture").GetLevelDescription(0).Width);
 
             PictureBox view = Control<PictureBox>("renderBox");
             Editor.Raise(view, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0));
