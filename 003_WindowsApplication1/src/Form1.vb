@@ -97,8 +97,8 @@ Public Class Form1
                     ' Lines starting with "X" lose that letter from the first field, are drawn
                     ' blue and are joined to the centre. All other lines are drawn red.
                     If st.StartsWith("X") Then
-                        xcord = Convert.ToSingle(arr(0).Remove(0, 1)) ' Turns string to single
-                        ycord = Convert.ToSingle(arr(1))
+                        ' Turns string to single; a line whose fields are not numbers is skipped.
+                        If Not (Single.TryParse(arr(0).Remove(0, 1), xcord) AndAlso Single.TryParse(arr(1), ycord)) Then Continue For
                         Dim x0, y0 As Single
                         ' Coordinates are divided by 8 and shifted into the 768×768 box, with y
                         ' negated. For example, X800 -400 gives (481.44, 431.44).
@@ -107,9 +107,8 @@ Public Class Form1
                         canvas.DrawRectangle(Pens.Blue, x0, y0, 2, 2)
                         canvas.DrawLine(Pens.Blue, x0, y0, 384, 384) 'canter is at 384,384 cordinate
                     Else
-                        ' Convert.ToSingle reads the number in the current culture's format.
-                        xcord = Convert.ToSingle(arr(0)) ' Turns string to single
-                        ycord = Convert.ToSingle(arr(1))
+                        ' TryParse reads the number in the current culture's format.
+                        If Not (Single.TryParse(arr(0), xcord) AndAlso Single.TryParse(arr(1), ycord)) Then Continue For
                         Dim x, y As Single
                         x = xcord / 8 + 381.44
                         y = -ycord / 8 + 381.44

@@ -53,6 +53,16 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub LinesOfThreeOrFourFieldsThatAreNotNumbersAreSkipped()
+        Show()
+        f.Text1.Text = "0 0 0" & vbCrLf & "first red track" & vbCrLf & "Xa b c d" & vbCrLf & "X800 -400 0"
+        f.drwmap.PerformClick()
+        Dim bmp = CType(f.pbox.Image, Bitmap)
+        Assert.True(HasColor(bmp, 481, 431, Color.Blue))
+        Assert.False(HasColor(bmp, 381, 381, Color.Red))
+    End Sub
+
+    <Fact>
     Public Sub TypedCoordinatesDrawTheYellowMarkerAndLettersAreRefused()
         Dim letter As New KeyPressEventArgs("a"c), digit As New KeyPressEventArgs("5"c)
         Raise(f.xcordt, "OnKeyPress", letter)
