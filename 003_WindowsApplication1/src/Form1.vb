@@ -64,8 +64,8 @@ Public Class Form1
     End Sub
 
     Private Sub pbox_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pbox.Paint
-        ' The marker is drawn only on the first paint after a coordinate edit. Any later repaint,
-        ' such as Form1_Activated's Refresh, finds chk1 True and leaves it out.
+        ' chk1 stays False, so the marker is drawn on every paint and a later repaint, such as
+        ' Form1_Activated's Refresh, keeps it on the map.
         If chk1 = False Then
             Dim X1, Y1 As Single
             ' The marker uses the same mapping as the plotted points, with y negated so larger
@@ -74,7 +74,6 @@ Public Class Form1
             Y1 = -ycord1 / 8 + 381.44
 
             e.Graphics.DrawRectangle(Pens.Yellow, X1, Y1, 2, 2)
-            chk1 = True
         End If
     End Sub
 

@@ -76,6 +76,10 @@ Public Class Form1Tests
         Dim bmp As New Bitmap(768, 768)
         f.pbox.DrawToBitmap(bmp, New Rectangle(0, 0, 768, 768))
         Assert.True(HasColor(bmp, 481, 481, Color.Yellow))
+        ' A repaint, as when the window is activated or uncovered, keeps the marker.
+        bmp = New Bitmap(768, 768)
+        f.pbox.DrawToBitmap(bmp, New Rectangle(0, 0, 768, 768))
+        Assert.True(HasColor(bmp, 481, 481, Color.Yellow))
         Assert.Empty(boxes.Said)
     End Sub
 
