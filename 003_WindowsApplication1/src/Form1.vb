@@ -118,7 +118,11 @@ Public Class Form1
 
             End If
         Next
+        canvas.Dispose()
+        ' The track drawn before is no longer shown or saved once the new one replaces it.
+        Dim old As Image = pbox.Image
         pbox.Image = g
+        If old IsNot Nothing Then old.Dispose()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -141,6 +145,8 @@ Public Class Form1
             ' the map area on the left is kept.
             g.CopyFromScreen(Me.Left, Me.Top, 0, 0, Me.Size, CopyPixelOperation.SourceCopy)
             bm.Save(filenewname, System.Drawing.Imaging.ImageFormat.Jpeg)
+            g.Dispose()
+            bm.Dispose()
             If tm.Checked = True Then
             ElseIf tm.Checked = False Then
 
@@ -233,6 +239,7 @@ Public Class Form1
     Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ' The toggle depends on the button text matching exactly.
         If Button2.Text = "Unload Map" Then
+            pbox.BackgroundImage.Dispose()
             pbox.BackgroundImage = Nothing
             Button2.Text = "Load Map"
         ElseIf Button2.Text = "Load Map" Then
