@@ -287,7 +287,7 @@ B:      If Len(strDir) < 5 Then
                 dblCoo = .lngAreaID / 8
                 nsqNode.lngLB_y = (Int(dblCoo)) * 750 - 3000
                 nsqNode.lngRB_x = ((.lngAreaID Mod 8) + 1) * 750 - 3000
-                dblCoo = .lngAreaID / 9
+                dblCoo = .lngAreaID / 8
                 nsqNode.lngRB_y = (Int(dblCoo)) * 750 - 3000
             End With
             blnState = True
@@ -297,7 +297,7 @@ B:      If Len(strDir) < 5 Then
                 dblCoo = .lngAreaID / 8
                 nsqNode.lngLB_y = (Int(dblCoo)) * 750 - 3000
                 nsqNode.lngRB_x = ((.lngAreaID Mod 8) + 1) * 750 - 3000
-                dblCoo = .lngAreaID / 9
+                dblCoo = .lngAreaID / 8
                 nsqNode.lngRB_y = (Int(dblCoo)) * 750 - 3000
             End With
             blnState = True

@@ -128,6 +128,17 @@ Public Class Form1Tests
         Assert.True(f.Button1.Visible AndAlso f.Button4.Visible AndAlso f.Button13.Visible)
     End Sub
 
+    ' Area 8 is column 0 of row 1: both bottom corners lie on that row's south edge.
+    <Theory>
+    <InlineData(1, 0)>
+    <InlineData(0, 1)>
+    Public Sub TheAreaSquareOfTheFirstNodeLiesInOneRowOfTheGrid(ByVal n1a As Integer, ByVal n1b As Integer)
+        Dim data = MakeDat(n1a, n1b, 0, 0)
+        data(20 + 18) = 8
+        Open(data)
+        Assert.Equal({-3000L, -2250L, -2250L, -2250L}, {nsqNode.lngLB_x, nsqNode.lngLB_y, nsqNode.lngRB_x, nsqNode.lngRB_y})
+    End Sub
+
     <Fact>
     Public Sub BrokenFilesAreReportedAndTheNextOpenStillWorks()
         Dim f = Open(MakeDat(3, 0, 0, 0).Take(50).ToArray())
