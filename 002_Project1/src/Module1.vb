@@ -494,11 +494,22 @@ Recompile:
         blnReachedEnd = True
 
         GoTo A
-' Any error in a load or write is shown on StatusBarPanel2, and the loop returns to waiting.
+' Any error in a load or write is shown on StatusBarPanel2, the file read or written is closed,
+' and the loop returns to waiting.
 eh:
         Form1.DefInstance.StatusBarPanel2.Text = ("Error: " & CType(Err.Number, String) & ", " & Err.Description)
         Form1.DefInstance.pbrDecompile.Visible = False
+        CloseFiles()
         Resume A
+    End Sub
+
+    ''' <summary>
+    ''' Closes the files Decompile opened. An error in its handler would end the load thread, so a
+    ''' close that fails as well (a write to a full disk fails again when flushed) is passed over.
+    ''' </summary>
+    Private Sub CloseFiles()
+        On Error Resume Next
+        FileClose()
     End Sub
 
     ''' <summary>

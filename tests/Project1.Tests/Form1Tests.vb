@@ -90,7 +90,7 @@ Public Class Form1Tests
             f = New Form1()
             f.Show()
         End If
-        ' A file that failed to load stays open in the load thread, so each open gets its own file.
+        ' Each open gets its own file.
         Dim path = IO.Path.Combine(dir, "nodes" & IO.Directory.GetFiles(dir).Length & ".dat")
         IO.File.WriteAllBytes(path, data)
         f.StatusBarPanel2.Text = ""
@@ -158,6 +158,19 @@ Public Class Form1Tests
         Dim f = Open(data)
         Assert.Equal(data, WriteOut())
         Assert.True(f.Button4.Visible AndAlso f.Button13.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub AWriteThatFailsClosesItsFile()
+        ' Section 1 counts one node less than 1a and 1b hold: the load fills its progress bar, and
+        ' the write's last step passes the end of its bar and fails.
+        Dim data = MakeDat(1, 1, 0, 0)
+        data(0) = 1
+        Dim f = Open(data)
+        strFout = IO.Path.Combine(dir, "out.dat")
+        blnRestartC = True
+        Assert.True(WaitFor(Function() f.StatusBarPanel2.Text.StartsWith("Error")))
+        IO.File.Open(strFout, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
     End Sub
 
     <Theory>
