@@ -101,27 +101,29 @@ IhaveError:
                    If CLng(txtEntry.Text) < LBound(typarrSect2) Or CLng(txtEntry.Text) > UBound(typarrSect2) Then
                        MsgBox("Wrong entry")
                    Else
-                       ' Fields are written one at a time. If a conversion fails, the fields
-                       ' already written keep their new values and the error shows in the status
-                       ' bar.
+                       ' Fields are written one at a time into a copy of the record, which
+                       ' replaces it once all have converted. If a conversion fails, the record
+                       ' keeps its old values and the error shows in the status bar.
                        j = CLng(txtEntry.Text)
+                       Dim rec As typSect2 = typarrSect2(j)
                        'turn text into variable
-                       typarrSect2(j).bytUnkA1 = CByte(txtUnkA1.Text)
+                       rec.bytUnkA1 = CByte(txtUnkA1.Text)
                        ' CByte accepts only 0 to 255. Empty text, or a value such as 256, raises
                        ' an error that goes to IhaveError.
-                       typarrSect2(j).bytUnkA2 = CByte(txtUnkA2.Text)
-                       typarrSect2(j).bytUnkA3 = CByte(txtUnkA3.Text)
-                       typarrSect2(j).bytUnkA4 = CByte(txtUnkA4.Text)
+                       rec.bytUnkA2 = CByte(txtUnkA2.Text)
+                       rec.bytUnkA3 = CByte(txtUnkA3.Text)
+                       rec.bytUnkA4 = CByte(txtUnkA4.Text)
                        ' CShort limits Area ID and Node ID to -32768 to 32767, even though the
                        ' stored fields are named lng.
-                       typarrSect2(j).lngAreaID = CShort(txtAreaID.Text)
-                       typarrSect2(j).lngNodeID = CShort(txtNodeID.Text)
-                       typarrSect2(j).bytUnkB1 = CByte(txtUnkB1.Text)
-                       typarrSect2(j).bytUnkB2 = CByte(txtUnkB2.Text)
-                       typarrSect2(j).bytUnkB3 = CByte(txtUnkB3.Text)
-                       typarrSect2(j).bytUnkB4 = CByte(txtUnkB4.Text)
-                       typarrSect2(j).bytUnkB5 = CByte(txtUnkB5.Text)
-                       typarrSect2(j).bytUnkB6 = CByte(txtUnkB6.Text)
+                       rec.lngAreaID = CShort(txtAreaID.Text)
+                       rec.lngNodeID = CShort(txtNodeID.Text)
+                       rec.bytUnkB1 = CByte(txtUnkB1.Text)
+                       rec.bytUnkB2 = CByte(txtUnkB2.Text)
+                       rec.bytUnkB3 = CByte(txtUnkB3.Text)
+                       rec.bytUnkB4 = CByte(txtUnkB4.Text)
+                       rec.bytUnkB5 = CByte(txtUnkB5.Text)
+                       rec.bytUnkB6 = CByte(txtUnkB6.Text)
+                       typarrSect2(j) = rec
                        Me.Close()
                        ' This still runs after Close, because Close does not leave this handler.
                        Form1.DefInstance.Label4.Text = vbNullString

@@ -257,7 +257,7 @@ Public Class Form1Tests
         edit.txtUnkA2.Text = "256"
         edit.btnOK.PerformClick()
         Assert.StartsWith("Error: 6, ", edit.StatusBar1.Text)
-        Assert.Equal(7, CInt(typarrSect2(0).bytUnkA1))
+        Assert.Equal(1, CInt(typarrSect2(0).bytUnkA1))
         Assert.Equal(2, CInt(typarrSect2(0).bytUnkA2))
         Assert.True(edit.Visible)
         edit.Close()
