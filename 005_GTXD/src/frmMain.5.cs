@@ -171,7 +171,7 @@ namespace G_TXD
             for (int i = 0; i < txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems.Count; i++)
             {
 
-                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage = txdArchives[archivesTabControl.SelectedIndex].TextureArchive.filpTexture(
+                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage = txdArchives[archivesTabControl.SelectedIndex].TextureArchive.flipTexture(
                     txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage,
                     (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].Width, 
                     (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].Height,

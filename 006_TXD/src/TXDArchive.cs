@@ -364,7 +364,7 @@ namespace TXD
 			}
 
 			/// <summary>A flipped copy of texture (every level, same format): upside down, or mirrored.</summary>
-			public Texture filpTexture(Texture texture, int width, int height, bool vertically)
+			public Texture flipTexture(Texture texture, int width, int height, bool vertically)
 			{
 				Texture flipped = new Texture(device, width, height, texture.LevelCount, Usage.None, texture.GetLevelDescription(0).Format, Pool.Managed);
 				for(int level = 0; level < texture.LevelCount; level++)

@@ -308,8 +308,8 @@ namespace TXD.Tests
 		{
 			TXDArchive archive = Load(WriteArchive(VC));
 			Texture image = archive.Textures[0].TextureImage;
-			int[] down = Pixels(archive.filpTexture(image, 4, 2, true));
-			int[] mirrored = Pixels(archive.filpTexture(image, 4, 2, false));
+			int[] down = Pixels(archive.flipTexture(image, 4, 2, true));
+			int[] mirrored = Pixels(archive.flipTexture(image, 4, 2, false));
 			Assert.Equal(ColourPixels.Skip(4).Concat(ColourPixels.Take(4)), down);
 			Assert.Equal(new[] { 3, 2, 1, 0, 7, 6, 5, 4 }.Select(i => ColourPixels[i]), mirrored);
 		}
