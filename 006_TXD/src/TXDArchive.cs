@@ -699,10 +699,10 @@ namespace TXD
 				return texture;
 			}
 
-			/// <summary>The alpha field as the editor sets it: 861165636 (SA) or 1 with alpha, 0 without.</summary>
+			/// <summary>The alpha field as the editor sets it: the DXT3 format value (SA, whatever the texture's format) or 1 with alpha, 0 without.</summary>
 			private static void setAlphaUsed(TXDTexture texture)
 			{
-				texture.AlphaUsed = !texture.UsingAlpha ? 0 : texture.PlatformID == 9 ? 861165636 : 1;
+				texture.AlphaUsed = !texture.UsingAlpha ? 0 : texture.PlatformID == 9 ? (int)Format.Dxt3 : 1;
 			}
 
 			private static void setCompression(TXDTexture texture)
