@@ -11,7 +11,7 @@ namespace TXD.Tests
 {
 	public class ArchiveTests : IDisposable
 	{
-		const int GTA3 = 134283263, VC = 268697599, SA = 402915327;
+		const int GTA3 = (int)GameTypeEnum.GTA3, VC = (int)GameTypeEnum.GTAVC, SA = (int)GameTypeEnum.SA;
 		readonly string dir = Path.Combine(Path.GetTempPath(), "txdtests-" + Guid.NewGuid().ToString("N"));
 
 		public ArchiveTests() { Directory.CreateDirectory(dir); }
