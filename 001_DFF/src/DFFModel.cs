@@ -462,7 +462,7 @@ namespace DFF
 
         private void parseAtomicData()
         {
-            clump.Atmoic = new RWAtomic(br.ReadInt32(), br.ReadInt32(), br.ReadInt32(), br.ReadInt32());
+            clump.Atomic = new RWAtomic(br.ReadInt32(), br.ReadInt32(), br.ReadInt32(), br.ReadInt32());
             readHeader();
         }
 

@@ -33,7 +33,7 @@ namespace DFF
 
         public RWFrameList FrameList { get { return frameList; } set { frameList = value; } }
         public RWGeometryList GeometryList { get { return geometryList; } set { geometryList = value; } }
-        public RWAtomic Atmoic { get { return atomic; } set { atomic = value; } }
+        public RWAtomic Atomic { get { return atomic; } set { atomic = value; } }
 
         /// <summary>
         /// Releases the meshes built for the geometries and drops the parts of the model.

@@ -46,7 +46,7 @@ namespace DFF.Tests
             Assert.Equal(3, split.FaceIndex);
             Assert.Equal(new[] { 0, 2, 3 }, split.Vertex);
             Assert.Equal(2, geometry.Subsetmap.Length);
-            Assert.NotNull(clump.Atmoic);
+            Assert.NotNull(clump.Atomic);
         }
 
         // Clump and geometry versions that carry bytes of their own: the 8 bytes after the clump's
