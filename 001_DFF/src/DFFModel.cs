@@ -391,9 +391,9 @@ namespace DFF
                 // Subset k maps to the split's material index. Subset numbering follows file
                 // order.
                 clump.GeometryList.Geometry[geometryPos].Subsetmap[k] = new SubsetMap(k, clump.GeometryList.Geometry[geometryPos].MaterialSplit.SplitInfo[k].MaterialIndex);
-                // FaceIndex is used here as the number of indices that follow, 4 bytes each.
-                ensureAvailable(clump.GeometryList.Geometry[geometryPos].MaterialSplit.SplitInfo[k].FaceIndex, 4);
-                for (i = 0; i < clump.GeometryList.Geometry[geometryPos].MaterialSplit.SplitInfo[k].FaceIndex; i += 1)
+                // IndexCount is the number of indices that follow, 4 bytes each.
+                ensureAvailable(clump.GeometryList.Geometry[geometryPos].MaterialSplit.SplitInfo[k].IndexCount, 4);
+                for (i = 0; i < clump.GeometryList.Geometry[geometryPos].MaterialSplit.SplitInfo[k].IndexCount; i += 1)
                 {
                     clump.GeometryList.Geometry[geometryPos].MaterialSplit.SplitInfo[k].Vertex[i] = br.ReadInt32();
                 }

@@ -90,19 +90,19 @@ namespace DFF
     /// </summary>
     public class RWMaterialSplitInfo
     {
-        int faceIndex;
+        int indexCount;
         int materialIndex;
         int[] vertex;
 
-        public RWMaterialSplitInfo(int faceIndex, int materialIndex)
+        public RWMaterialSplitInfo(int indexCount, int materialIndex)
         {
-            this.faceIndex = faceIndex;
+            this.indexCount = indexCount;
             this.materialIndex = materialIndex;
-            vertex = new int[faceIndex];
+            vertex = new int[indexCount];
         }
 
         public int MaterialIndex { get { return materialIndex; } }
-        public int FaceIndex { get { return faceIndex; } }
+        public int IndexCount { get { return indexCount; } }
         public int[] Vertex { get { return vertex; } }
     }
 

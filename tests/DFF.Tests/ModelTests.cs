@@ -43,7 +43,7 @@ namespace DFF.Tests
             Assert.Equal(2, geometry.MaterialSplit.SplitCount);
             RWMaterialSplitInfo split = geometry.MaterialSplit.SplitInfo[1];
             Assert.Equal(1, split.MaterialIndex);
-            Assert.Equal(3, split.FaceIndex);
+            Assert.Equal(3, split.IndexCount);
             Assert.Equal(new[] { 0, 2, 3 }, split.Vertex);
             Assert.Equal(2, geometry.Subsetmap.Length);
             Assert.NotNull(clump.Atomic);
