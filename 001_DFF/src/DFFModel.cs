@@ -208,7 +208,7 @@ namespace DFF
         {
             clump = new RWClump(br.ReadInt32());
             // These versions carry 8 extra bytes after the clump's count, and they are skipped.
-            if (Header.VersionNumber == 0x1003FFFF || Header.VersionNumber == 0x1803FFFF || Header.VersionNumber == 0x1C02000A)
+            if (Header.VersionNumber == (int)GameTypeEnum.GTAVC || Header.VersionNumber == (int)GameTypeEnum.SA || Header.VersionNumber == 0x1C02000A)
             {
                 br.BaseStream.Position += 8;
             }
@@ -297,7 +297,7 @@ namespace DFF
                 ensureAvailable(clump.GeometryList.Geometry[geometryPos].VertexCount, 4);
                 clump.GeometryList.Geometry[geometryPos].ColoringInfo = new RWGeometryColorInfo[clump.GeometryList.Geometry[geometryPos].VertexCount];
                 // These versions carry 12 extra bytes before the colour data.
-                if (Header.VersionNumber == 0x0800FFFF || Header.VersionNumber == 784)
+                if (Header.VersionNumber == (int)GameTypeEnum.GTA3 || Header.VersionNumber == (int)GameTypeEnum.GTA3HD)
                 {
                     br.BaseStream.Position += 12;
                 }
