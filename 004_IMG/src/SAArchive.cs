@@ -162,7 +162,7 @@ namespace IMG
             this.getLowestOffset();
             this.getDIRGap();
 
-            int num = this.archiveFiles.Length;
+            int firstNewIndex = this.archiveFiles.Length;
             this.increaseArchiveFiles(files.Length);
             long offset = 0;
             long size = 0;
@@ -215,7 +215,7 @@ namespace IMG
                 {
                     //Keep what is done so far: close the archive and save its directory
                     bw.Close();
-                    Array.Resize(ref this.archiveFiles, num + i);
+                    Array.Resize(ref this.archiveFiles, firstNewIndex + i);
                     this.saveDIR();
                     throw;
                 }
@@ -234,7 +234,7 @@ namespace IMG
                 truncatedPath = this.commonTools.getLastSection(files[i],'\\');                                    
                 if(truncatedPath.Length > 24) truncatedPath = this.getTruncatedName(truncatedPath);            
 
-                this.archiveFiles[num + i] = new DIRItem((lastOffset/2048),(size/2048),truncatedPath);
+                this.archiveFiles[firstNewIndex + i] = new DIRItem((lastOffset/2048),(size/2048),truncatedPath);
   
                 lastOffset += size;
                   

@@ -373,7 +373,7 @@ namespace IMG
         {
             this.getGreatestOffset();
 
-            int num = this.archiveFiles.Length;
+            int firstNewIndex = this.archiveFiles.Length;
             this.increaseArchiveFiles(files.Length);
             BinaryWriter bw = new BinaryWriter(File.Open(this.imgFile,FileMode.Open));
             BinaryReader br;
@@ -402,7 +402,7 @@ namespace IMG
                 {
                     //Keep what is done so far: close the archive and save its directory
                     bw.Close();
-                    Array.Resize(ref this.archiveFiles, num + i);
+                    Array.Resize(ref this.archiveFiles, firstNewIndex + i);
                     this.saveDIR();
                     throw;
                 }
@@ -431,7 +431,7 @@ namespace IMG
                 
                 if(truncatedPath.Length > 24) truncatedPath = this.getTruncatedName(truncatedPath);            
 
-                this.archiveFiles[num + i] = new DIRItem((offset/2048),size,truncatedPath);
+                this.archiveFiles[firstNewIndex + i] = new DIRItem((offset/2048),size,truncatedPath);
              
                 offset += (size * 2048);
                 br.Close();
