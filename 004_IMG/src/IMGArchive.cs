@@ -26,7 +26,7 @@ namespace IMG
         void getGreatestOffset();
         int GreatestOffset { get; set; }
         void increaseArchiveFiles();
-        void increaseArchiveFiles(int inceaseAmmount);
+        void increaseArchiveFiles(int increaseAmount);
         DateTime IMGLastWrite { get; set; }
         DateTime DIRLastWrite { get; set; }
         DIRItem[] Files { get; }

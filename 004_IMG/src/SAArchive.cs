@@ -635,10 +635,10 @@ namespace IMG
         /// <summary>
         /// Decreases the size of the archiveFiles array
         /// </summary>
-        /// <param name="decrementAmmount">By how many do you wish to decrement the array by</param>
-        public void decreaseArchiveFiles(int decrementAmmount)
+        /// <param name="decrementAmount">By how many do you wish to decrement the array by</param>
+        public void decreaseArchiveFiles(int decrementAmount)
         {
-            DIRItem[] temp = new DIRItem[this.archiveFiles.Length - decrementAmmount];
+            DIRItem[] temp = new DIRItem[this.archiveFiles.Length - decrementAmount];
             int k = 0;
 
             for(int i =0;i<this.archiveFiles.Length;i++)
@@ -670,10 +670,10 @@ namespace IMG
         /// <summary>
         /// Increases the directory size
         /// </summary>
-        /// <param name="inceaseAmmount">How many spaces to increase by</param>
-        public void increaseArchiveFiles(int inceaseAmmount)
+        /// <param name="increaseAmount">How many spaces to increase by</param>
+        public void increaseArchiveFiles(int increaseAmount)
         {
-            DIRItem[] temp = new DIRItem[this.archiveFiles.Length+inceaseAmmount];
+            DIRItem[] temp = new DIRItem[this.archiveFiles.Length+increaseAmount];
             for(int i = 0;i<this.archiveFiles.Length;i++)
             {
                 temp[i] = this.archiveFiles[i];
