@@ -517,8 +517,7 @@ namespace IMG
         /// <returns>The truncated version</returns>
         private string getTruncatedName(string originalString)
         {
-            string nameCopy = originalString;
-            string[] tokens = nameCopy.Split(new char[] {'.'});
+            string[] tokens = originalString.Split(new char[] {'.'});
             
             //No extension, or one that leaves no room for the name: keep the first 24 characters
             if(tokens.Length == 1 || tokens[tokens.Length -1].Length > 22)
