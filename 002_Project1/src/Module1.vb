@@ -538,9 +538,9 @@ eh:
         Else
         End If
         Dim i As Integer
-        Dim c As String
+        Dim c As Integer
         For i = 1 To Len(strString)
-            c = CType(Asc(Mid(strString, i, 1)), String)
+            c = Asc(Mid(strString, i, 1))
             If (c < 48) Or (c > 57) Then
                 Return False
             End If
