@@ -535,7 +535,6 @@ eh:
         'check for alphanumeric
         If UCase(strString) <> LCase(strString) Then
             Return False
-        Else
         End If
         Dim i As Integer
         Dim c As Integer
