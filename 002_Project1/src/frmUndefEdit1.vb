@@ -145,7 +145,7 @@ Public Class frmUndefEdit1
         End If
         Exit Sub
 Err:
-        StatusBar1.Text = "Error: " & Err().Number & ", " & Err().Description
+        StatusBar1.Text = "Error: " & Err.Number & ", " & Err.Description
         Exit Sub
     End Sub
 
@@ -245,7 +245,7 @@ Err:
         Form1.DefInstance.Label4.Text = ""
         Exit Sub
 Err:
-        StatusBar1.Text = "Error: " & Err().Number & ", " & Err().Description
+        StatusBar1.Text = "Error: " & Err.Number & ", " & Err.Description
         Exit Sub
     End Sub
 
