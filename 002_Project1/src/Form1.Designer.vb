@@ -117,7 +117,7 @@ Partial Class Form1
         Me.Button13.Visible = False
         '
         'Button5 to Button12 and Button14: the load thread hides and shows them with the others,
-        'but no job needs them, so they are not placed on the window.
+        'but none of them has a click handler, so they are not placed on the window.
         '
         '
         'Label4
