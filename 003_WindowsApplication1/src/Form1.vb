@@ -3,7 +3,7 @@ Public Class Form1
     Dim xcord, ycord As Single
     Dim xcord1, ycord1 As Single
     Dim allfilepath As String
-    Dim appPats As String = Application.StartupPath
+    Dim appPath As String = Application.StartupPath
     Private mouseOffset As Point
     Private isMouseDown As Boolean = False
     Dim chk1 As Boolean
@@ -36,7 +36,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        pbox.BackgroundImage = Image.FromFile(Path.Combine(appPats, "map", "map.jpg"))
+        pbox.BackgroundImage = Image.FromFile(Path.Combine(appPath, "map", "map.jpg"))
     End Sub
 
     Private Sub pbox_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -130,7 +130,7 @@ Public Class Form1
         Dim TimeOfDay As String() = New String(6) {Now.Year, Now.Month, Now.Day, Now.Hour, Now.Minute, Now.Second, Now.Millisecond}
         Dim FileName As String = String.Concat(TimeOfDay)
         FileName = FileName.Replace("/", "")
-        Dim filenewname As String = Path.Combine(appPats, "Screen" & FileName & ".jpeg")
+        Dim filenewname As String = Path.Combine(appPath, "Screen" & FileName & ".jpeg")
 
         Dim tsrt As Integer
         If wmp.Checked = True Then
@@ -243,7 +243,7 @@ Public Class Form1
             pbox.BackgroundImage = Nothing
             Button2.Text = "Load Map"
         ElseIf Button2.Text = "Load Map" Then
-            pbox.BackgroundImage = Image.FromFile(Path.Combine(appPats, "map", "map.jpg"))
+            pbox.BackgroundImage = Image.FromFile(Path.Combine(appPath, "map", "map.jpg"))
             Button2.Text = "Unload Map"
         End If
 

@@ -13,11 +13,11 @@ Public Class Form1Tests
     End Sub
 
     Public Sub New()
-        ' The program reads its map and writes its screen images beside the exe (appPats); here
+        ' The program reads its map and writes its screen images beside the exe (appPath); here
         ' that is a temporary folder holding the shipped map.
         Directory.CreateDirectory(Path.Combine(dir, "map"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "map", "map.jpg"), Path.Combine(dir, "map", "map.jpg"))
-        GetType(Form1).GetField("appPats", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, dir)
+        GetType(Form1).GetField("appPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, dir)
     End Sub
 
     Private Sub Show()
