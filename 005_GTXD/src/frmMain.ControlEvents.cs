@@ -462,7 +462,7 @@ namespace G_TXD
 			{
 				for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length ; i++)
 				{
-					if(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.GameType == 402915327) // 0x1803FFFF
+					if(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.GameType == (int)GameTypeEnum.SA)
 					{
 						// Archives of this game type get this constant instead of 1. Unchecking
 						// writes 0 for every game type.

@@ -253,10 +253,9 @@ namespace G_TXD
                                 // out empty in the new texture.
                                 TextureLoader.FilterTexture(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].TextureImage, 0, Filter.Linear);
                                 // fix raster type
-                                if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.GameType == 402915327)
+                                if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.GameType == (int)GameTypeEnum.SA)
                                 {
-                                    // The raster format is forced only for the GameType value that
-                                    // mergeArchives assigns to format 2.
+                                    // The raster format is forced only in San Andreas archives.
                                     txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems[i].Index].RasterFormat = 33280;
                                 }
 
@@ -477,13 +476,13 @@ namespace G_TXD
                 switch (mw.ArchiveFormat)
                 {
                     case 0:
-                        outputArchive.GameType = 134283263;
+                        outputArchive.GameType = (int)GameTypeEnum.GTA3;
                         break;
                     case 1:
-                        outputArchive.GameType = 268697599;
+                        outputArchive.GameType = (int)GameTypeEnum.GTAVC;
                         break;
                     case 2:
-                        outputArchive.GameType = 402915327;
+                        outputArchive.GameType = (int)GameTypeEnum.SA;
                         break;
                 }
 
