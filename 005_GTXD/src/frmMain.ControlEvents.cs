@@ -342,7 +342,7 @@ namespace G_TXD
 
 			// Only the alpha view needs an open, selected texture. The mask is generated before
 			// the status icon is swapped.
-			displayMode = 2;
+			displayMode = renderMode.Alpha;
 			this.generateAlpha();
 			this.SBDisplay.Image = this.SBDisplayAlpha.Image;
 		}

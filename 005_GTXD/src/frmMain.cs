@@ -25,8 +25,8 @@ namespace G_TXD {
 		private Sprite sprite;
 		private int selectedTexture;
 		/// <summary>
-		/// This selects what the view shows. Only the value 2 is tested in this file, and it
-		/// selects the alpha view.
+		/// This selects what the view shows. Only renderMode.Alpha is tested, and it selects the
+		/// alpha view.
 		/// </summary>
 		private int displayMode;//1-Texture, 2-Alpha, 3-Mixture
 		private Point mouseStart;
@@ -407,9 +407,9 @@ namespace G_TXD {
 				sprite.End();
 				return;
 			}
-			// The alpha view is used only when the texture actually carries alpha. Otherwise mode
-			// 2 falls back to the normal drawing.
-			if(displayMode == 2 && txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].UsingAlpha) {
+			// The alpha view is used only when the texture actually carries alpha. Otherwise the
+			// alpha mode falls back to the normal drawing.
+			if(displayMode == renderMode.Alpha && txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].UsingAlpha) {
 				renderAlpha();
 			} else {
 				renderNormal();
@@ -456,7 +456,7 @@ namespace G_TXD {
 
 			// In alpha view, the level is copied from alphaTexture when the texture uses alpha;
 			// otherwise it comes from the texture's own image.
-			if(displayMode == 2 && txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].UsingAlpha) {
+			if(displayMode == renderMode.Alpha && txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].UsingAlpha) {
 				//from surface (Destination texture, source texture, filter, colour-key
 				SurfaceLoader.FromSurface(MipTexture.GetSurfaceLevel(0), alphaTexture.GetSurfaceLevel(mipMapSlider.Value), Filter.None, 0);
 			} else {
