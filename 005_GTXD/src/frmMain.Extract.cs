@@ -294,7 +294,7 @@ namespace G_TXD
             // nothing is selected.
             if (txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems.Count == 1)
             {
-                quicExtractAlphasSingle();
+                quickExtractAlphasSingle();
             }
             else
             {
@@ -329,7 +329,7 @@ namespace G_TXD
 
             if (txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems.Count == 1)
             {
-                quicExtractTexturesSingle();
+                quickExtractTexturesSingle();
             }
             else
             {
@@ -339,7 +339,7 @@ namespace G_TXD
             SBMain.Text = language.getValue("0185");
         }
 
-        private void quicExtractAlphasSingle()
+        private void quickExtractAlphasSingle()
         {
             ImageFileFormat format = ImageFileFormat.Bmp;
             string extension = ".bmp";
@@ -442,7 +442,7 @@ namespace G_TXD
             SBMain.Visible = true;
         }
 
-        private void quicExtractTexturesSingle()
+        private void quickExtractTexturesSingle()
         {
             ImageFileFormat format = ImageFileFormat.Bmp;
             string extension = ".bmp";
