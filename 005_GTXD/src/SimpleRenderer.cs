@@ -35,7 +35,7 @@ namespace G_TXD
         /// <summary>
         /// Creates the device; false when Direct3D refuses one, and Device then stays null.
         /// </summary>
-        public bool initalizeGraphics()
+        public bool initializeGraphics()
         {
             try
             {

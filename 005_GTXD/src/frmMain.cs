@@ -272,7 +272,7 @@ namespace G_TXD {
 			renderer = new SimpleRenderer(renderBox,this);
 			// The render hook and the idle loop are attached only when graphics initialised.
 			// Without a device nothing ever calls renderer.render().
-			if(renderer.initalizeGraphics()) {
+			if(renderer.initializeGraphics()) {
 				renderCallback = new SimpleRenderer.RenderEvent(renderer_OnRender);
 				renderer.OnRender += renderCallback;
 				Application.Idle += new EventHandler(this.Application_Idle);
@@ -283,7 +283,7 @@ namespace G_TXD {
 			// frmMain_Load reports the failure and closes the form.
 			if(renderer.Device != null) {//maintain a valid direct3d session
 				SBGames.Image = SBGameSA.Image;
-				initalizeSpritesAndFilth();
+				initializeSpritesAndFilth();
 				readSettings();
 				populateRecentFileListing();
 				readLanguages();
@@ -325,7 +325,7 @@ namespace G_TXD {
 			SBMain.Text = "G-TXD " + version + " " + language.getValue("0068");
 		}
 
-		public void initalizeSpritesAndFilth() {
+		public void initializeSpritesAndFilth() {
 			sprite = new Sprite(renderer.Device);
 			// The splash logo is optional. When the file is missing, splash stays null and the
 			// empty view draws nothing.
