@@ -131,7 +131,7 @@ namespace G_TXD
             }
         }
 
-        public int[] SelectedIndexs
+        public int[] SelectedIndexes
         {
             get { return this.selectedIndexes; }
             set { this.selectedIndexes = value; }

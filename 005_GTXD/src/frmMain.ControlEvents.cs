@@ -390,14 +390,14 @@ namespace G_TXD
 			}
 			int i = 0;
 
-			// SelectedIndexs is rebuilt from the current list selection before the wrap value is
+			// SelectedIndexes is rebuilt from the current list selection before the wrap value is
 			// written to each selected texture.
 			txdArchives[archivesTabControl.SelectedIndex].makeSelectionList();
-			for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length ; i++)
+			for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes.Length ; i++)
 			{
 				// The drop list's position is stored directly as the wrap value, so the order of
 				// its items must match the values the archive expects.
-				txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureWrapU = (byte)wrapDropListU.SelectedIndex;
+				txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureWrapU = (byte)wrapDropListU.SelectedIndex;
 			}
 			txdArchives[archivesTabControl.SelectedIndex].ChangesMade = true;
 			txdArchives[archivesTabControl.SelectedIndex].reselectItems();
@@ -424,9 +424,9 @@ namespace G_TXD
 			int i = 0;
 
 			txdArchives[archivesTabControl.SelectedIndex].makeSelectionList();
-			for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length ; i++)
+			for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes.Length ; i++)
 			{
-				txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureWrapV = (byte)wrapDropListV.SelectedIndex;
+				txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureWrapV = (byte)wrapDropListV.SelectedIndex;
 			}
 			txdArchives[archivesTabControl.SelectedIndex].ChangesMade = true;
 			txdArchives[archivesTabControl.SelectedIndex].reselectItems();
@@ -460,31 +460,31 @@ namespace G_TXD
 			txdArchives[archivesTabControl.SelectedIndex].makeSelectionList();
 			if(alphaUsedCheckbox.Checked)
 			{
-				for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length ; i++)
+				for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes.Length ; i++)
 				{
 					if(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.GameType == (int)GameTypeEnum.SA)
 					{
 						// Archives of this game type get this constant instead of 1. Unchecking
 						// writes 0 for every game type.
-						txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaUsed = 861165636;
+						txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaUsed = 861165636;
 					}
 					else
 					{
-						txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaUsed = 1;
+						txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaUsed = 1;
 					}
-					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].UsingAlpha = true;
-					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.checkRasterFormat(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
-					txdArchives[archivesTabControl.SelectedIndex].repaintItem(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
+					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].UsingAlpha = true;
+					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.checkRasterFormat(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
+					txdArchives[archivesTabControl.SelectedIndex].repaintItem(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
 				}
 			}
 			else
 			{
-				for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length ; i++)
+				for(i = 0 ; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes.Length ; i++)
 				{
-					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaUsed = 0;
-					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].UsingAlpha = false;
-					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.checkRasterFormat(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
-					txdArchives[archivesTabControl.SelectedIndex].repaintItem(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
+					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaUsed = 0;
+					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].UsingAlpha = false;
+					txdArchives[archivesTabControl.SelectedIndex].TextureArchive.checkRasterFormat(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
+					txdArchives[archivesTabControl.SelectedIndex].repaintItem(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
 				}
 			}
 			txdArchives[archivesTabControl.SelectedIndex].ChangesMade = true;

@@ -47,7 +47,7 @@ namespace G_TXD
 
             bool errored = false;
 
-            // The selection is recorded into SelectedIndexs and then cleared. Each texture is then
+            // The selection is recorded into SelectedIndexes and then cleared. Each texture is then
             // reselected one at a time inside the loop, so generateAlpha and the saves below act
             // on one texture per pass.
             txdArchives[archivesTabControl.SelectedIndex].makeSelectionList();
@@ -56,12 +56,12 @@ namespace G_TXD
             int dxtType = 0;
             // Any DXTCNumber not listed below leaves dxtType as it was for the previous texture in
             // this loop, or 0 for the first one. Values 8 and 9 are stored as 1 and 3.
-            for (int i = 0; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length; i++)
+            for (int i = 0; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes.Length; i++)
             {
                 try
                 {
-                    txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].Selected = true;
-                    selectedTexture = txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i];
+                    txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].Selected = true;
+                    selectedTexture = txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i];
 
                     generateAlpha();
                     // The loop index i goes into both temp file names, so each selected texture
@@ -83,7 +83,7 @@ namespace G_TXD
 
                     if (result != DialogResult.Cancel)
                     {
-                        switch (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].DXTCNumber)
+                        switch (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].DXTCNumber)
                         {
                             case 0:
                                 dxtType = 0;
@@ -104,9 +104,9 @@ namespace G_TXD
 
                         // The texture and alpha names are kept from the existing entry. Only the
                         // image data comes from the two temp bitmaps.
-                        TXD.AddingTexture texture = new TXD.AddingTexture(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureName, Application.StartupPath + "\\temp\\t_edit_temp_" + i + ".bmp", txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaName, Application.StartupPath + "\\temp\\edit_temp_" + i + ".bmp", dxtType, true);
+                        TXD.AddingTexture texture = new TXD.AddingTexture(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureName, Application.StartupPath + "\\temp\\t_edit_temp_" + i + ".bmp", txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaName, Application.StartupPath + "\\temp\\edit_temp_" + i + ".bmp", dxtType, true);
 
-                        txdArchives[archivesTabControl.SelectedIndex].TextureArchive.replaceTexture(texture, txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
+                        txdArchives[archivesTabControl.SelectedIndex].TextureArchive.replaceTexture(texture, txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
                     }
                 }
                 catch (System.ComponentModel.Win32Exception)

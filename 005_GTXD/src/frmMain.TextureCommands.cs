@@ -39,14 +39,14 @@ namespace G_TXD
             openFileDialog1.Multiselect = false;
             openFileDialog1.FileName = "";
 
-            // This loop walks the SelectedIndexs snapshot rather than SelectedItems, because the
+            // This loop walks the SelectedIndexes snapshot rather than SelectedItems, because the
             // list view selection is cleared and changed item by item inside the loop.
-            for (int i = 0; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs.Length; i++)
+            for (int i = 0; i < txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes.Length; i++)
             {
                 // A texture that already uses alpha gets no dialog and is counted as failed.
-                if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].UsingAlpha == false)
+                if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].UsingAlpha == false)
                 {
-                    txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].Selected = true;
+                    txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].Selected = true;
                     // The selected item tells the user which texture this alpha mask is for.
                     dr = openFileDialog1.ShowDialog();
                     // Cancelling skips this texture without counting it as added or failed.
@@ -55,49 +55,49 @@ namespace G_TXD
                         //load the image temporarily
                         imgInfo = TextureLoader.ImageInformationFromFile(openFileDialog1.FileName);
                         // check dimensions
-                        if (imgInfo.Width == txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].Width
-                            && imgInfo.Height == txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].Height)
+                        if (imgInfo.Width == txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].Width
+                            && imgInfo.Height == txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].Height)
                         {
                             // Any earlier temporary texture is dropped before generateTexture
                             // builds a new one from the colour image plus the mask.
                             if (tempTexture != null)
                             { tempTexture = null; }
                             tempTexture = txdArchives[archivesTabControl.SelectedIndex].TextureArchive.generateTexture(
-                                 txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureImage,
+                                 txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureImage,
                                  TextureLoader.FromFile(renderer.Device, openFileDialog1.FileName), imgInfo);
                             //copy the textures
                             SurfaceLoader.FromSurface(
-                                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureImage.GetSurfaceLevel(0),
+                                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureImage.GetSurfaceLevel(0),
                                 tempTexture.GetSurfaceLevel(0), Filter.None, 0);
                             // set alpha stuff
-                            txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaUsed = 1;
+                            txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaUsed = 1;
                             // AlphaUsed and UsingAlpha are both set so that checkRasterFormat
                             // below sees the texture as alpha-bearing.
-                            txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].UsingAlpha = true;
+                            txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].UsingAlpha = true;
                             // fix raster, mips etc
-                            txdArchives[archivesTabControl.SelectedIndex].TextureArchive.checkRasterFormat(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
+                            txdArchives[archivesTabControl.SelectedIndex].TextureArchive.checkRasterFormat(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
                             // add alpha name if it doesnt exist already
-                            if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaName == "")
+                            if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaName == "")
                             {
                                 // The default alpha name is the texture name with "_a" appended,
                                 // so "wall" becomes "wall_a". An existing alpha name is kept.
-                                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].AlphaName = txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureName + "_a";
+                                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaName = txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureName + "_a";
                             }
                             txdArchives[archivesTabControl.SelectedIndex].ChangesMade = true;
-                            txdArchives[archivesTabControl.SelectedIndex].repaintItem(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]);
+                            txdArchives[archivesTabControl.SelectedIndex].repaintItem(txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]);
                             numAdded++;
                             tempTexture.Dispose();
                         }
                         else { numFailed++; }
                         // generate mipmaps
-                        txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureImage.GenerateMipSubLevels();
+                        txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureImage.GenerateMipSubLevels();
                         // Level 0 already holds the new pixels. FilterTexture rebuilds the lower
                         // levels from it with a linear filter.
-                        TextureLoader.FilterTexture(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].TextureImage, 0, Filter.Linear);
+                        TextureLoader.FilterTexture(txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].TextureImage, 0, Filter.Linear);
                     }
                     // The item is deselected again so that only one texture shows as selected per
                     // dialog.
-                    txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexs[i]].Selected = false;
+                    txdArchives[archivesTabControl.SelectedIndex].ListViewControl.Items[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].Selected = false;
                 }
                 else { numFailed++; }
             }
