@@ -842,7 +842,7 @@ namespace G_TXD
                 // Which format?
                 if (txdArchives[archivesTabControl.SelectedIndex].TextureArchive.extractTexture(selectedTexture, saveFileDialog1.FileName, getFormatFromString(saveFileDialog1.FileName)))
                 {
-                    SBMain.Text = SBMain.Text = "1 " + language.getValue("0185");
+                    SBMain.Text = "1 " + language.getValue("0185");
                     settings.setValue("lastExtractPath", saveFileDialog1.FileName.Replace(commonTools.getLastSection(saveFileDialog1.FileName, '\\'), ""));
                 }
                 else
