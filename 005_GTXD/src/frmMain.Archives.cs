@@ -135,8 +135,7 @@ namespace G_TXD
             // at Length - 1.
             if (txdArchives == null)
             {
-                Archive[] newArray2 = new Archive[1];
-                return newArray2;
+                return new Archive[1];
             }
             Archive[] newArray = new Archive[originalArray.Length + 1];
             for (int x = 0; x < originalArray.Length; x++)
@@ -219,9 +218,7 @@ namespace G_TXD
                 this.wrapDropListU.SelectedIndex = (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureWrapU;
                 this.wrapDropListV.SelectedIndex = (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureWrapV;
 
-                int dumpVar = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures.Length;
-
-                SBCount.Text = dumpVar + " " + language.getValue("0024");
+                SBCount.Text = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures.Length + " " + language.getValue("0024");
                 this.renderer.InfoMessage = "Alpha used: " + this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].AlphaUsed +
                     "\r\nCompression: " + this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].DXTCNumber +
                     "\r\nPlatform ID: " + this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].PlatformID +

@@ -241,8 +241,7 @@ namespace G_TXD
         public static string FromUnicodeByteArray(byte[] characters)
         {
             UnicodeEncoding encoding = new UnicodeEncoding();
-            string constructedString = encoding.GetString(characters);
-            return constructedString;
+            return encoding.GetString(characters);
         }
         #endregion
         #region Language Array Handling

@@ -32,8 +32,7 @@ namespace CustomControls.OS
         {
             // The flags are cast to SWP_Flags only to print named flag values; values without a
             // defined name still print as a number.
-            string szPosition = x + ":" + y + ":" + cx + ":" + cy + ":" + ((SWP_Flags)flags).ToString();
-            return szPosition;
+            return x + ":" + y + ":" + cx + ":" + cy + ":" + ((SWP_Flags)flags).ToString();
         }
     }
     #endregion
