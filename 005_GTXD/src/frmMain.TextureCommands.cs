@@ -409,7 +409,7 @@ namespace G_TXD
             { return; }
 
             // The indices are copied first because generateAlpha below works on the list view
-            // selection, and item 368 changes SelectedItems while the loop runs.
+            // selection, and selecting each texture with an alpha changes SelectedItems in the loop.
             int[] selT = new int[txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems.Count];
             int i = 0;
 
@@ -445,7 +445,7 @@ namespace G_TXD
                                        ImageFileFormat.Bmp, alphaTexture);
                 }
             }
-            // This count is read after the loop, so it includes any items selected at 368.
+            // This count is read after the loop, so it includes the items selected for their alphas.
             SBMain.Text = txdArchives[archivesTabControl.SelectedIndex].ListViewControl.SelectedItems.Count.ToString() + " " + language.getValue("0272");
         }
 
