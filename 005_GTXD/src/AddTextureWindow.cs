@@ -619,35 +619,35 @@ namespace G_TXD
         /// <summary>
         /// The box allows one character, so only a digit gets through the parse. "0" is raised to
         /// 1, making the range 1 to 9. An empty box or a lone "-" throws FormatException, which
-        /// leaves the marker value in perc and changes nothing.
+        /// leaves the marker value in levels and changes nothing.
         /// </summary>
         private void mipTextBox_TextChanged(object sender, EventArgs e)
         {
             if (updatingProperties == false)
             {
                 // Marker meaning "nothing parsed". The level is applied to the selected rows only
-                // when perc no longer holds it.
-                int perc = -270383;
+                // when levels no longer holds it.
+                int levels = -270383;
 
                 try
                 {
-                    perc = Convert.ToInt32(this.mipTextBox.Text);
+                    levels = Convert.ToInt32(this.mipTextBox.Text);
                 }
                 catch (FormatException) { }
 
-                if (perc != -270383)
+                if (levels != -270383)
                 {
-                    if (perc < 1)
-                        perc = 1;
+                    if (levels < 1)
+                        levels = 1;
 
                     for (int i = 0; i < texturesListView.SelectedItems.Count; i++)
                     {
-                        textures[texturesListView.SelectedItems[i].Index].MipLevels = perc;
+                        textures[texturesListView.SelectedItems[i].Index].MipLevels = levels;
                     }
 
                     // Writes the clamped value back so the box shows what was stored, e.g. "0"
                     // becomes "1".
-                    mipTextBox.Text = perc.ToString();
+                    mipTextBox.Text = levels.ToString();
                     texturesListView.Focus();
                 }
             }
