@@ -229,7 +229,7 @@ namespace G_TXD
             // from.
             String otherFile = file.Replace(lastSection, ""); ;
             String temporaryAlphaName = "";
-            int c = 1;
+            int compression = 1;
             bool isAlpha = false;
 
             // Checks each configured ending in order and takes the first mask that exists. For
@@ -244,7 +244,7 @@ namespace G_TXD
                     temporaryAlphaName = tpNametmp + alphaEnds[i];
                     isAlpha = true;
                     // A texture with a mask starts as DXT3 (3), one without as DXT1 (1).
-                    c = 3;
+                    compression = 3;
                     break;
                 }
             }
@@ -256,7 +256,7 @@ namespace G_TXD
             }
 
             textures = increaseTextureArray(textures);
-            textures[textures.Length - 1] = new AddingTexture(tpNametmp, file, temporaryAlphaName, otherFile, c, isAlpha);
+            textures[textures.Length - 1] = new AddingTexture(tpNametmp, file, temporaryAlphaName, otherFile, compression, isAlpha);
 
             temporary = new ListViewItem(textures[textures.Length - 1].TextureName);
             temporary.SubItems.Add(textures[textures.Length - 1].AlphaName);
