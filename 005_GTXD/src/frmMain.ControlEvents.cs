@@ -466,7 +466,7 @@ namespace G_TXD
 					{
 						// Archives of this game type get this constant instead of 1. Unchecking
 						// writes 0 for every game type.
-						txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaUsed = 861165636;
+						txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[txdArchives[archivesTabControl.SelectedIndex].SelectedIndexes[i]].AlphaUsed = (int)Format.Dxt3;
 					}
 					else
 					{
