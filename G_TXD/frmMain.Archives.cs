@@ -215,8 +215,8 @@ namespace G_TXD
                 }
                 this.textureNameTextBox.Text = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureName;
                 this.alphaNameTextBox.Text = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].AlphaName;
-                this.wrapDropListU.SelectedIndex = (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureWrapU;
-                this.wrapDropListV.SelectedIndex = (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureWrapV;
+                this.wrapDropListU.SelectedIndex = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureWrapU;
+                this.wrapDropListV.SelectedIndex = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureWrapV;
 
                 SBCount.Text = this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures.Length + " " + language.getValue("0024");
                 this.renderer.InfoMessage = "Alpha used: " + this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].AlphaUsed +
@@ -485,11 +485,11 @@ namespace G_TXD
             // The alpha preview is rebuilt as a separate A8R8G8B8 copy so the source texture's own
             // surface is never changed; any earlier preview is disposed first to avoid leaking
             // device memory.
-            alphaTexture = new Microsoft.DirectX.Direct3D.Texture(this.renderer.Device, (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].Width, (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].Height, (int)this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].MipMaps, Microsoft.DirectX.Direct3D.Usage.None, Microsoft.DirectX.Direct3D.Format.A8R8G8B8, Microsoft.DirectX.Direct3D.Pool.Managed);
+            alphaTexture = new Microsoft.DirectX.Direct3D.Texture(this.renderer.Device, this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].Width, this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].Height, this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].MipMaps, Microsoft.DirectX.Direct3D.Usage.None, Microsoft.DirectX.Direct3D.Format.A8R8G8B8, Microsoft.DirectX.Direct3D.Pool.Managed);
             Microsoft.DirectX.Direct3D.SurfaceLoader.FromSurface(alphaTexture.GetSurfaceLevel(0), this.txdArchives[this.archivesTabControl.SelectedIndex].TextureArchive.Textures[this.selectedTexture].TextureImage.GetSurfaceLevel(0), Microsoft.DirectX.Direct3D.Filter.None, 0);
             // The locked buffer is indexed [x, y] with Width first, so the loops below use alphaY
             // as the column and alphaX as the row despite the names.
-            this.alphaImageData = (int[,])alphaTexture.LockRectangle(typeof(int), 0, Microsoft.DirectX.Direct3D.LockFlags.None, new int[2] { (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Width, (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Height });
+            this.alphaImageData = (int[,])alphaTexture.LockRectangle(typeof(int), 0, Microsoft.DirectX.Direct3D.LockFlags.None, new int[2] { txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Width, txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Height });
             for (alphaX = 0; alphaX < txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Height; alphaX++)
             {
                 for (alphaY = 0; alphaY < txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[selectedTexture].Width; alphaY++)

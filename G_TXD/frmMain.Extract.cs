@@ -152,9 +152,9 @@ namespace G_TXD
             // The texture is copied into a single-level A8R8G8B8 managed texture so that locking
             // it yields one 32-bit ARGB int per pixel, whatever the archive texture's own format
             // is. Only selectedTexture is processed, not every selected item.
-            tempTexture = new Texture(renderer.Device, (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
+            tempTexture = new Texture(renderer.Device, txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
                 selectedTexture].Width,
-                (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
+                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
                 selectedTexture].Height, 1, Usage.None, Format.A8R8G8B8, Pool.Managed);
 
             SurfaceLoader.FromSurface(tempTexture.GetSurfaceLevel(
@@ -221,9 +221,9 @@ namespace G_TXD
 
             // Same lock, invert and copy-back sequence as invertTextures. The only difference is
             // that each pixel goes through InvertAlphaColor instead of InvertColor.
-            tempTexture = new Texture(renderer.Device, (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
+            tempTexture = new Texture(renderer.Device, txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
                 selectedTexture].Width,
-                (int)txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
+                txdArchives[archivesTabControl.SelectedIndex].TextureArchive.Textures[
                 selectedTexture].Height, 1, Usage.None, Format.A8R8G8B8, Pool.Managed);
 
             SurfaceLoader.FromSurface(tempTexture.GetSurfaceLevel(
