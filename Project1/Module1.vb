@@ -349,11 +349,11 @@ B:      If Len(strDir) < 5 Then
         FileClose(lngFileNum)
 
         Dim strData As String
-        strData = ("Section 1: " & CType(hdrHeader.lngSect1, String) & vbNewLine)
-        strData += ("Section 1a: " & CType(hdrHeader.lngSect1a, String) & vbNewLine)
-        strData += ("Section 1b: " & CType(hdrHeader.lngSect1b, String) & vbNewLine)
-        strData += ("Section 2: " & CType(hdrHeader.lngSect2, String) & vbNewLine)
-        strData += ("Section 3/5/6: " & CType(hdrHeader.lngSect3, String))
+        strData = ("Section 1: " & hdrHeader.lngSect1 & vbNewLine)
+        strData += ("Section 1a: " & hdrHeader.lngSect1a & vbNewLine)
+        strData += ("Section 1b: " & hdrHeader.lngSect1b & vbNewLine)
+        strData += ("Section 2: " & hdrHeader.lngSect2 & vbNewLine)
+        strData += ("Section 3/5/6: " & hdrHeader.lngSect3)
         Form1.DefInstance.Label4.Text = strData
 
         Form1.DefInstance.StatusBarPanel1.Text = "Ready"
@@ -497,7 +497,7 @@ Recompile:
 ' Any error in a load or write is shown on StatusBarPanel2, the file read or written is closed,
 ' and the loop returns to waiting.
 eh:
-        Form1.DefInstance.StatusBarPanel2.Text = ("Error: " & CType(Err.Number, String) & ", " & Err.Description)
+        Form1.DefInstance.StatusBarPanel2.Text = ("Error: " & Err.Number & ", " & Err.Description)
         Form1.DefInstance.pbrDecompile.Visible = False
         CloseFiles()
         Resume A
